@@ -100,7 +100,7 @@ Public Class assnClass
                 If TempList.Count > 0 Then
                     Dim lstr As String = TempList(0).ToString
                     TempList.Remove(lstr)
-                    For Each str In TmpList
+                    For Each str As String In TmpList
                         ' TmpList keeps every word ever dispatched, so each word is checked at
                         ' most once. A duplicate skips the sleep and leaves OldTime unchanged.
                         If str = lstr Then Continue While
