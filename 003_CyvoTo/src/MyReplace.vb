@@ -72,7 +72,7 @@ Public Class MyReplace
     Public Function ReplaceCaseK(ByVal label As String) As String
         If TagLib Is Nothing Then
             Dim Tags As New Dictionary(Of String, String)
-            Dim LibFile As String = Path.Combine(Path.GetDirectoryName(GetType(MyReplace).Assembly.Location), "RuleLib.txt")
+            Dim LibFile As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "RuleLib.txt")
             For Each Line As String In File.ReadAllLines(LibFile)
                 Dim p As Integer = InStr(Line, "=")
                 If p > 1 Then Tags(Left(Line, p - 1)) = Mid(Line, p + 1)

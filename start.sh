@@ -1,0 +1,10 @@
+#!/usr/bin/env bash
+# Starts the program: builds it first if needed, starts the stand-ins, and runs it with Mono
+# (under xvfb-run when there is no display).
+set -e
+cd "$(dirname "$0")"
+[ -f 002_DrasaRo/src/bin/Debug/net48/DrasaRo.exe ] || dotnet build DomainHunter.slnx
+bash stubs/setup.sh
+export MONO_IOMAP=all
+cd 002_DrasaRo/src/bin/Debug/net48
+if [ -n "$DISPLAY" ]; then exec mono DrasaRo.exe; else exec xvfb-run -a -s "-screen 0 1280x800x24" mono DrasaRo.exe; fi

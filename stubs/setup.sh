@@ -1,0 +1,17 @@
+#!/usr/bin/env bash
+# Sets up the stand-ins for the tests and the program (see README): points every host name the
+# code calls at 127.0.0.1 in /etc/hosts (as root, once), builds the kernel32 stand-in and starts
+# the WHOIS and web stand-in (stubs/Server) unless it already answers. Run from the repository root
+# after the build.
+set -e
+root=$(pwd)
+hosts=$(grep -o '"whois\.centralnic\.net|[^"]*"' 003_CyvoTo/src/WhoisTable.vb | tr -d '"' | tr '|' '\n' | sed 's/^[^,]*,//' | sort -u)
+hosts="$hosts www.baidu.com baike.baidu.com dict.baidu.com www.so.com www.namejet.com www.cnnic.cn httpapi.com chaojizhan.com api.zgsj.com www.portal.example domainapi.example"
+for h in $hosts; do
+  grep -qE "^127\.0\.0\.1[[:space:]]+$h\$" /etc/hosts || echo "127.0.0.1 $h" >> /etc/hosts
+done
+mkdir -p run
+if ! (exec 3<>/dev/tcp/127.0.0.1/43) 2>/dev/null; then
+  nohup mono stubs/Server/bin/Debug/net48/StandIn.exe "$root/run" > run/standin.log 2>&1 &
+  for i in $(seq 50); do (exec 3<>/dev/tcp/127.0.0.1/80) 2>/dev/null && break; sleep 0.2; done
+fi
