@@ -186,6 +186,7 @@ Public Class LeftMenu
         If Not OldMid = Mid Then
             OldMid = Mid
             Dim myThread As New Thread(AddressOf DrawMove)
+            myThread.Start()
         End If
 
     End Sub

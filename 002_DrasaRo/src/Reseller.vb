@@ -98,7 +98,7 @@ Public Class Reseller
     ''' </summary>
     Private Sub T_ReturnList(ByVal L As List(Of String))
         RushList = L
-        Dim Rdomain As New CyvoTo.Rush_Domain(L)
+        Dim Rdomain As New CyvoTo.Rush_Domain(L) With {._RushApi = 1, ._Reid = Reid, ._ApiKey = ApiKey, ._Userid = CustomerId, ._ComId = com_reg_contact_id, ._CnId = cn_reg_contact_id, ._DoPassword = Dpassword}
         AddHandler Rdomain.MyEvent, AddressOf Rd_MyEvent : AddHandler Rdomain.RunEvent, AddressOf Rd_RunEvent
         Call New Threading.Thread(AddressOf Rdomain.RunRush).Start()
 

@@ -156,7 +156,7 @@ Public Class Baike
                 RndFind()
             Case "倒序"
                 RevFind()
-            Case "正序"
+            Case "正序", "顺序"
                 OrdFind()
             Case "联想"
                 LinFind()

@@ -42,7 +42,7 @@ Public Class GetCnSer
     Public Sub runByAct()
         For i As Integer = 0 To DelUrl.Count - 1
             '开始下载
-            Dim NowDown As New DownLoad(DelUrl(i), Application.StartupPath + "\待删域名列表 \", CStr(i) & ".txt")
+            Dim NowDown As New DownLoad(DelUrl(i), Application.StartupPath + "\待删域名列表\", CStr(i) & ".txt")
             AddHandler NowDown.DownPro, New DownLoad.DownProEventHandler(AddressOf NowDown_DownPro)
             Dim Thread_D As System.Threading.Thread
             Thread_D = New System.Threading.Thread(AddressOf NowDown.DownStar)
