@@ -17,7 +17,7 @@ Public Class CSysXML
         NowLab = tab
     End Sub
     ''' <summary>
-    ''' Returns True when the file loads. Otherwise the file is overwritten with an empty Root and
+    ''' Returns True when the file loads. Otherwise the file is overwritten with an empty root and
     ''' False is returned, leaving nothing loaded.
     ''' </summary>
     Public Function XML_Create() As Boolean
@@ -27,7 +27,7 @@ Public Class CSysXML
         Catch ex As Exception
             Dim objXmlTextWriter As XmlTextWriter = New XmlTextWriter(XmlFile, System.Text.Encoding.UTF8)
             objXmlTextWriter.WriteStartDocument()
-            objXmlTextWriter.WriteStartElement("Root") '创建根节点 
+            objXmlTextWriter.WriteStartElement("root") '创建根节点 
             objXmlTextWriter.WriteEndElement()
             objXmlTextWriter.WriteEndDocument()
             objXmlTextWriter.Flush()
