@@ -31,7 +31,7 @@ Public Class RushTests
         Dim Log As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "run", "registrations.txt")
         Dim Line As String = Nothing
         Assert.True(WaitFor(Function()
-                                Line = File.ReadAllLines(Log).FirstOrDefault(Function(l) l.StartsWith(Name & "|"))
+                                If File.Exists(Log) Then Line = File.ReadAllLines(Log).FirstOrDefault(Function(l) l.StartsWith(Name & "|"))
                                 Return Line IsNot Nothing
                             End Function))
         Return Line
