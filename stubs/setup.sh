@@ -1,8 +1,8 @@
 #!/usr/bin/env bash
 # Sets up the stand-ins for the tests and the program (see README): points every host name the
-# code calls at 127.0.0.1 in /etc/hosts (as root, once), builds the kernel32 stand-in and starts
-# the WHOIS and web stand-in (stubs/Server) unless it already answers. Run from the repository root
-# after the build.
+# code calls at 127.0.0.1 in /etc/hosts (as root, once), maps the forms' Windows Chinese fonts to
+# one that is here (stubs/fonts) and starts the WHOIS and web stand-in (stubs/Server) unless it
+# already answers. Run from the repository root after the build.
 set -e
 root=$(pwd)
 hosts=$(grep -o '"whois\.centralnic\.net|[^"]*"' 003_CyvoTo/src/WhoisTable.vb | tr -d '"' | tr '|' '\n' | sed 's/^[^,]*,//' | sort -u)
@@ -10,6 +10,7 @@ hosts="$hosts www.baidu.com baike.baidu.com dict.baidu.com www.so.com www.nameje
 for h in $hosts; do
   grep -qE "^127\.0\.0\.1[[:space:]]+$h\$" /etc/hosts || echo "127.0.0.1 $h" >> /etc/hosts
 done
+cmp -s stubs/fonts/30-windows-chinese-fonts.conf /etc/fonts/conf.d/30-windows-chinese-fonts.conf || cp stubs/fonts/30-windows-chinese-fonts.conf /etc/fonts/conf.d/ 2>/dev/null || true
 mkdir -p run
 if ! (exec 3<>/dev/tcp/127.0.0.1/43) 2>/dev/null; then
   nohup mono stubs/Server/bin/Debug/net48/StandIn.exe "$root/run" > run/standin.log 2>&1 &
