@@ -140,6 +140,7 @@ Public Class Baidu
 
             ' The non-VIP limit is enforced inside Baike; Return_Exit reports it.
             newFind.IsVip = Me.IsVip
+            newFind.Max = MaxId
             '新词库
             newFind.Ftyp = Me.ComboBar1._SelectStr
             newFind.Styp = Me.ComboBar2._SelectStr
