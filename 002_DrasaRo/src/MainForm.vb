@@ -45,9 +45,9 @@ Public Class MainForm
         Panel._IsVip = Account._IsVip
         Hook(Panel, "ReturnSoft", "ReturnSoft")
         Hook(Panel, "RegDomian", "RegDomian")
-        For Each Old As Control In Content.Controls.Cast(Of Control).ToList
-            Old.Dispose()
-        Next
+        ' The panel shown before is taken out but not disposed: a run it started may still hand it
+        ' results from worker threads.
+        Content.Controls.Clear()
         Panel.Dock = DockStyle.Fill
         Content.Controls.Add(Panel)
     End Sub
