@@ -115,4 +115,36 @@ Public Class DoLibTests
         Assert.Contains("ab.com" & vbTab & "已被注册", Output)
         Assert.Contains("cd.com" & vbTab & "未被注册", Output)
     End Sub
+
+    <Fact>
+    Public Sub LatinaAddsEachNameOnceThenLooksItUp()
+        BesideProgram("CnLib.Dll")
+        Dim Added As New List(Of String)
+        Dim Edited As New List(Of String)
+        Dim Words As New Latina("weixin 微信 zz", ".com") With {._AppIsRun = True, ._RulePause = False}
+        AddHandler Words.Settle, Sub(act, d)
+                                     SyncLock Added
+                                         If act = "Add" Then Added.Add(d.Dname & "|" & d.Beian) Else Edited.Add(d.Dname & "|" & d.IsReg)
+                                     End SyncLock
+                                 End Sub
+        Words.Getlist()
+        Assert.True(WaitFor(Function() Edited.Count >= 4))
+        Thread.Sleep(1000)
+        Assert.Equal({"weishen.com|微信", "weixin.com|weixin", "weixin.com|微信", "zz.com|zz"}, Added.OrderBy(Function(x) x).ToArray)
+        Assert.Equal({"weishen.com|未被注册", "weixin.com|已被注册", "weixin.com|已被注册", "zz.com|未被注册"}, Edited.OrderBy(Function(x) x).ToArray)
+    End Sub
+
+    <Fact>
+    Public Sub BaikeCrawlReadsEntriesAndTheirViews()
+        BesideProgram("CnLib.Dll")
+        Dim Got As New Dictionary(Of String, DoInfo)
+        Dim Crawl As New Baike With {.Ftyp = "正序", ._Len = "2-5", .suff = ".com", .Max = 3, .nowRun = True}
+        AddHandler Crawl.Return_Doinfo, Sub(act, d)
+                                            If act = "Edit" Then SyncLock Got : Got(d.Dname) = d : End SyncLock
+                                        End Sub
+        Crawl.run()
+        Assert.True(WaitFor(Function() Got.ContainsKey("zhongguo.com") AndAlso Got.ContainsKey("beijing.com")))
+        Assert.Equal(8837461, Got("zhongguo.com").BdPr)
+        Assert.Equal("已被注册", Got("beijing.com").IsReg)
+    End Sub
 End Class

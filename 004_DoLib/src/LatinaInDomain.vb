@@ -1,6 +1,6 @@
 ''' <summary>
-''' Checks one name made by Latina through DomainQ and reports it with the word it came from in
-''' Beian.
+''' Announces one name made by Latina as "Add", with the word it came from in Beian; Latina then
+''' looks it up through DomainQ itself.
 ''' </summary>
 Public Class LatinaInDomain
     Public Event MyEvent(ByVal act As String, ByVal d As DoInfo)
@@ -11,12 +11,7 @@ Public Class LatinaInDomain
         DoName = New DoInfo(d)
     End Sub
     Public Sub Run()
-        Dim Quest As New DomainQ(DoName)
-        AddHandler Quest.ReDoinfo, AddressOf Quest_ReDoinfo
-        Quest.DoMainIsReg()
-    End Sub
-    Private Sub Quest_ReDoinfo(ByVal re As DoInfo)
-        re.Beian = Source
-        RaiseEvent MyEvent("Edit", re)
+        DoName.Beian = Source
+        RaiseEvent MyEvent("Add", DoName)
     End Sub
 End Class

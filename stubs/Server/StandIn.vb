@@ -186,7 +186,7 @@ Module StandIn
     ''' <summary>Entry Id (any id up to the count; it wraps round) with links to three others.</summary>
     Private Function BaikeEntry(ByVal Id As Integer) As String
         Dim e() As String = Entries(Id Mod Entries.Count)
-        Dim Sb As New StringBuilder("<html><head><title>" & e(0) & "_百度百科</title></head><body><script>var lemma={newLemmaIdEnc:""" & Hex(Id Mod Entries.Count) & """}</script>")
+        Dim Sb As New StringBuilder("<html><head><title>" & e(0) & "_百度百科</title></head><body><script>var lemma={newLemmaIdEnc:""" & Hex(Id Mod Entries.Count) & """,versionId:" & (Id Mod Entries.Count) + 1 & "}</script>")
         For Each Other As Integer In {Id + 1, Id * 2 + 1, Id + 7}
             Sb.Append("<a href=""http://baike.baidu.com/view/" & (Other Mod Entries.Count) & ".htm"">" & Entries(Other Mod Entries.Count)(0) & "</a>")
         Next
