@@ -13,6 +13,18 @@ Module Env
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, Name), Path.Combine(Program, Name), True)
     End Sub
 
+    ''' <summary>A form's or panel's own member (a designer control, a field) by name.</summary>
+    Public Function Part(ByVal Owner As Object, ByVal Name As String) As Object
+        Dim Flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+        Dim Prop = Owner.GetType().GetProperty(Name, Flags)
+        Return If(Prop IsNot Nothing, Prop.GetValue(Owner), Owner.GetType().GetField(Name, Flags).GetValue(Owner))
+    End Function
+
+    ''' <summary>Calls a form's or panel's own event handler, as the control's event does.</summary>
+    Public Sub Handle(ByVal Owner As Object, ByVal Name As String)
+        Owner.GetType().GetMethod(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Owner, {Owner, EventArgs.Empty})
+    End Sub
+
     ''' <summary>Waits up to Seconds for Done, pumping the window messages meanwhile.</summary>
     Public Function WaitFor(ByVal Done As Func(Of Boolean), Optional ByVal Seconds As Integer = 30) As Boolean
         Dim Until As Date = Now.AddSeconds(Seconds)

@@ -195,4 +195,22 @@ Public Class JobTests
         Group._Isrun = False
         Assert.Equal({"aiai.com", "aian.com", "aiao.com"}, Got.Added.Take(3).ToArray)
     End Sub
+
+    <Fact>
+    Public Sub BaikeAssociationFollowsEachEntrysLinks()
+        BesideProgram("CnLib.Dll")
+        Dim Words As New List(Of String)
+        Dim Crawl As New Baike With {.Ftyp = "联想", .Styp = "纯汉字", ._Len = "二位", .suff = ".com", .Max = 19, .nowRun = True}
+        AddHandler Crawl.Return_Words, Sub(w As BaiKeC)
+                                           SyncLock Words : Words.Add(w._Words) : End SyncLock
+                                       End Sub
+        Dim Run As New Thread(AddressOf Crawl.run) With {.IsBackground = True}
+        Run.Start()
+        ' The home page's first link is entry 1 (北京); entry 2 (微信) is only linked from there.
+        Dim Found As Boolean = WaitFor(Function()
+                                           SyncLock Words : Return Words.Contains("微信") : End SyncLock
+                                       End Function)
+        Crawl.nowRun = False
+        Assert.True(Found)
+    End Sub
 End Class

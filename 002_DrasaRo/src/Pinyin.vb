@@ -169,6 +169,7 @@ Public Class Pinyin
     Private MyThread As Thread
     Private GR As New ByGroup
     Private Sub MyButton1_Click(sender As Object, e As EventArgs) Handles MyButton1.Click
+        Str1 = "" : Str2 = "" : Str3 = ""
         If Trim(Me.ComboBox1._SelectStr) = Trim(Me.ComboBox1._NullStr) Then
             MsgBox(Me.ComboBox1._NullStr)
             Exit Sub
@@ -219,7 +220,7 @@ Public Class Pinyin
         If StrTyp = PyTyp._KeyCode Or StrTyp = PyTyp._FullFixed Then
             ' The pattern box is single-choice, so removing commas leaves just the one chosen
             ' pattern.
-            Dim Str33 As String = Me.ComboBox3._SelectStr.Replace(",", "")
+            Dim Str33 As String = Trim(Me.ComboBox3._SelectStr.Replace(",", ""))
             GR = New ByGroup(Str1, Str2, Str33, DomName)
             ' The run flags are set before the thread starts, so Gabb sees the running, unpaused
             ' state from its first step.
@@ -234,7 +235,7 @@ Public Class Pinyin
             MyThread.Start()
 
         Else
-            If Me.ComboBox3._SelectStr = Me.ComboBox3._NullStr Then
+            If Trim(Me.ComboBox3._SelectStr) = Trim(Me.ComboBox3._NullStr) Then
                 MsgBox("请选择参数3")
                 Exit Sub
             End If

@@ -50,10 +50,10 @@ Partial Class asso
         Me.ComboBar1._LiHeight = 28
         Me.ComboBar1._MaxHeight = 320
         Me.ComboBar1._MinHeight = 32
-        Me.ComboBar1._NullStr = ""
+        Me.ComboBar1._NullStr = "选择域名后缀"
         Me.ComboBar1._OnlyOne = False
         Me.ComboBar1._SelectLi = CType(resources.GetObject("ComboBar1._SelectLi"), System.Collections.Generic.List(Of Integer))
-        Me.ComboBar1._SelectStr = "  "
+        Me.ComboBar1._SelectStr = "选择域名后缀  "
         Me.ComboBar1.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.ComboBar1.Location = New System.Drawing.Point(355, 3)

@@ -262,6 +262,8 @@ Public Class Baike
             ' The same page is fetched twice. One fetch is for the title and views, the other
             ' collects more view ids to feed ListId.
             Dim get_bkid As New GetSource("http://baike.baidu.com/view/" & ListId(I) & ".htm")
+            get_bkid._StrTop = "http://baike.baidu.com/view/"
+            get_bkid._StrBottom = ".htm"
             AddHandler get_bkid.MyEvents, AddressOf GetI_MyEvents
             Dim gi = get_bkid
             ThreadPool.QueueUserWorkItem(Sub() gi.GetLabels)
