@@ -27,4 +27,38 @@ Public Class PanelTests
             Assert.Equal(New MyReplace().ReplaceCaseK("两位单拼"), Part(Panel, "Str1"))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub RushListAddsTheTypedName()
+        Dim Name As String = "add" & Now.Ticks & ".com"
+        Using Main As New DrasaRo.MainForm
+            Main.Show()
+            Dim Panel As DrasaRo.RushDoList = MainWindowTests.ClickMenu(Main, "抢注域名列表")
+            Part(Panel, "TextBox1")._Text = Name
+            Handle(Panel, "MyButton2_Click")
+            Assert.True(WaitFor(Function() Rows(Panel).Any(Function(d) d.Dname = Name)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ResellerSettingsComeBackWhenThePanelOpensAgain()
+        Dim Boxes() As String = {"REID_TEXT", "APIKET_TEXT", "CUSTOMER_ID_TEXT", "REG_CONTACT_COM", "REG_CONTACT_CN", "DOMAIN_PASSWORD"}
+        Dim Ini As String = IO.Path.Combine(Program, "ResellerClub.ini")
+        IO.File.Delete(Ini)
+        ' A window of its own, as the main window's unpaid-version notice would stop the test.
+        Using Host As New Form
+            Dim Saved As New DrasaRo.Reseller
+            Host.Controls.Add(Saved)
+            Host.Show()
+            For Each Box As String In Boxes
+                Part(Saved, Box)._Text = LCase(Box)
+            Next
+            Handle(Saved, "MyButton1_Click")
+            Assert.True(WaitFor(Function() IO.File.Exists(Ini) AndAlso IO.File.ReadAllText(Ini).Contains("domain_password")))
+            Dim Reopened As New DrasaRo.Reseller
+            Host.Controls.Add(Reopened)
+            Assert.True(WaitFor(Function() Part(Reopened, "DOMAIN_PASSWORD")._Text = "domain_password"))
+            Assert.Equal(Boxes.Select(Function(b) LCase(b)), Boxes.Select(Function(b) CStr(Part(Reopened, b)._Text)))
+        End Using
+    End Sub
 End Class

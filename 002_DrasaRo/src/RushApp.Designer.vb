@@ -71,7 +71,7 @@ Partial Class RushApp
         '
         'TextBox2
         '
-        Me.TextBox2._defaultTxt = "请输入你的代理账号"
+        Me.TextBox2._defaultTxt = "请输入你的代理密码"
         Me.TextBox2._Ico = Nothing
         Me.TextBox2._IsPassword = False
         Me.TextBox2._IsRich = False

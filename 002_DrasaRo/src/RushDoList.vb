@@ -110,6 +110,11 @@ Public Class RushDoList
     ''' </summary>
     Public Delegate Sub DelegateHandler(ByVal DoName As CyvoTo.D_info)
 
+    Private Sub MyButton2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyButton2.Click
+        Call New CyvoTo.Text(Application.StartupPath & "\RushDomainList.csv", TextBox1._Text).WriteFile()
+        LoadRushList()
+    End Sub
+
     Private Sub MyButton3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyButton3.Click
         LoadRushList()
     End Sub

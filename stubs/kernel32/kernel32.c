@@ -12,9 +12,19 @@
 #define MAXLINES 4096
 static char *lines[MAXLINES];
 
+/* The file behind a Windows path: backslashes are separators, as for the program's own file
+ * calls (MONO_IOMAP), so both reach the same file. */
+static FILE *open_path(const char *file, const char *mode) {
+    char path[4096];
+    strncpy(path, file, sizeof path - 1);
+    path[sizeof path - 1] = 0;
+    for (char *p = path; *p; p++) if (*p == '\\') *p = '/';
+    return fopen(path, mode);
+}
+
 static int load(const char *file) {
     int n = 0;
-    FILE *f = fopen(file, "r");
+    FILE *f = open_path(file, "r");
     char buf[4096];
     if (!f) return 0;
     while (n < MAXLINES && fgets(buf, sizeof buf, f)) {
@@ -104,7 +114,7 @@ int WritePrivateProfileStringW(const char *app, const char *key, const char *val
     FILE *f;
     if (!app) return 0;
     n = load(file);
-    f = fopen(file, "w");
+    f = open_path(file, "w");
     if (!f) { release(n); return 0; }
     for (int i = 0; i < n; i++) {
         char copy[4096], *name, *k;
