@@ -61,4 +61,17 @@ Public Class PanelTests
             Assert.Equal(Boxes.Select(Function(b) LCase(b)), Boxes.Select(Function(b) CStr(Part(Reopened, b)._Text)))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub TypedListGivesOneNameALine()
+        Using Main As New DrasaRo.MainForm
+            Main.Show()
+            Dim Panel As DrasaRo.EmailSearch = MainWindowTests.ClickMenu(Main, "域名邮箱采集")
+            ' Lines typed into Mono's multiline box are joined with LF alone.
+            Part(Part(Panel, "TextBox1"), "TextBox1").Text = "baidu.com" & vbLf & "baidu.cn"
+            Handle(Panel, "MyButton2_Click")
+            Assert.True(WaitFor(Function() Rows(Panel).Count = 2 AndAlso Rows(Panel).All(Function(d) d.Email.Contains("@"))))
+            Assert.Equal("dns@baidu.cn", Rows(Panel)(1).Email)
+        End Using
+    End Sub
 End Class

@@ -30,7 +30,8 @@ Public Class TextBox
     End Property
     Public Property _Text() As String
         Get
-            Return TextBox1.Text
+            ' Lines are handed on joined with CR LF, as Windows' TextBox joins them (Mono's: LF).
+            Return TextBox1.Text.Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf)
         End Get
         Set(ByVal value As String)
             TextBox1.Text = value
