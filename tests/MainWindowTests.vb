@@ -9,10 +9,15 @@ Public Class MainWindowTests
         Dim Menu As RenteRix.LeftMenu = Main.Controls.OfType(Of RenteRix.LeftMenu).Single()
         Dim Rows As List(Of CyvoTo.LeftMenuLi) = GetType(RenteRix.LeftMenu).GetField("MenuList", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Menu)
         Dim Row As Integer = Rows.FindIndex(Function(r) r._Title = Title)
-        Dim Args As New MouseEventArgs(MouseButtons.Left, 1, 20, CInt((Row + 0.5) * Menu.Height / Rows.Count), 0)
-        For Each Handler As String In {"OnMouseDown", "OnMouseUp"}
-            GetType(Control).GetMethod(Handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Menu, {Args})
-        Next
+        Dim Over As New Point(20, CInt((Row + 0.5) * Menu.Height / Rows.Count))
+        Cursor.Position = Menu.PointToScreen(Over)
+        Dim Send = Sub(Handler As String, Y As Integer) GetType(Control).GetMethod(Handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Menu, {New MouseEventArgs(MouseButtons.Left, 1, Over.X, Y, 0)})
+        Send("OnMouseMove", Over.Y)
+        ' Mono hands the press on to the menu as the disabled strip under the pointer got it, in
+        ' the strip's coordinates; the moves and the release come in the menu's own.
+        Dim Strip As Control = Part(Menu, "MenuBox")
+        Send("OnMouseDown", Over.Y - Strip.Top)
+        Send("OnMouseUp", Over.Y)
         Application.DoEvents()
         Return Main.Controls.OfType(Of Panel).Single().Controls.Cast(Of Control).SingleOrDefault()
     End Function

@@ -186,7 +186,9 @@ Public Class LeftMenu
         If Not OldMid = Mid Then
             OldMid = Mid
             Dim myThread As New Thread(AddressOf DrawMove)
-            myThread.Start()
+            ' Drawn on the UI thread, which also draws b and paints m: two threads may not draw
+            ' on one bitmap.
+            DrawMove()
         End If
 
     End Sub
@@ -211,11 +213,13 @@ Public Class LeftMenu
 
     Private Sub LeftMenu_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseDown
         Dim Mid As Integer
+        ' The press is taken where the pointer is in this control: Mono hands a press on the
+        ' disabled MenuBox on in MenuBox's own coordinates, which are off by its scroll.
         If MenuBox.Height < Me.Height Then
-            Mid = Int(e.Y / Nheight)
+            Mid = Int(PointToClient(MousePosition).Y / Nheight)
             If Mid > MenuList.Count - 1 Then Exit Sub
         Else
-            Mid = Int(e.Y / (Me.Height / MenuList.Count))
+            Mid = Int(PointToClient(MousePosition).Y / (Me.Height / MenuList.Count))
         End If
         ' MouseDown sets the selection before MouseUp reports it.
         OldCid = Mid
