@@ -4,6 +4,9 @@
 set -e
 cd "$(dirname "$0")"
 [ -f 002_DrasaRo/src/bin/Debug/net48/DrasaRo.exe ] || dotnet build DomainHunter.slnx
+# Mono's thread pool starts from two threads a core, grows slowly and also serves the web requests
+# (Windows has I/O threads for them): the rush checks and the stand-in's answers need a hundred.
+export MONO_THREADS_PER_CPU=50
 bash stubs/setup.sh
 export MONO_IOMAP=all
 cd 002_DrasaRo/src/bin/Debug/net48

@@ -50,4 +50,30 @@ Public Class RushTests
         Dim Entry As New Rush_Do_li(Name, 0) With {._Userid = "agent", ._Password = "secret", ._DoPassword = "dp"}
         Assert.Equal(Name & "|chaojizhan.com|agent|secret|dp", RushFree(Entry, Name))
     End Sub
+
+    <Fact>
+    Public Sub EachFreeNameIsRegisteredOnceAndItsAnswerShown()
+        Dim Names As List(Of String) = Enumerable.Range(0, 3).Select(Function(i) "once" & Now.Ticks & i & ".com").ToList()
+        Dim Log As New List(Of String)
+        For Each Name As String In Names
+            Dim Entry As New Rush_Do_li(Name, 0) With {._Userid = "agent", ._Password = "secret"}
+            AddHandler Entry.RunEvent, Sub(s)
+                                           SyncLock Log : Log.Add(s) : End SyncLock
+                                       End Sub
+            ' The checks run five a second, so a second one finds the name free before the first
+            ' registration is answered.
+            For Each Check As Integer In {1, 2}
+                GetType(Rush_Do_li).GetMethod("Doth_ReDoinfo", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Entry, {New D_info(Name) With {.IsReg = "未被注册", .DoStaStr = "可以抢注"}})
+            Next
+        Next
+        Assert.True(WaitFor(Function()
+                                SyncLock Log : Return Names.All(Function(n) Log.Any(Function(l) l.Contains("Success: " & n & " 注册成功"))) : End SyncLock
+                            End Function))
+        Threading.Thread.Sleep(1000)
+        SyncLock Log
+            Assert.Equal(3, Log.Where(Function(l) l.Contains("已发送注册请求")).Count())
+            Assert.Equal(3, Log.Where(Function(l) l.Contains("Success")).Count())
+            Assert.DoesNotContain(Log, Function(l) l.Contains("Failed"))
+        End SyncLock
+    End Sub
 End Class

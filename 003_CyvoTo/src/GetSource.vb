@@ -57,6 +57,7 @@ Public Class GetSource
             Dim myStreamReader As New StreamReader(wResp.GetResponseStream())
             '读取内容到字符串sHTML
             sHTML = myStreamReader.ReadToEnd()
+            wResp.Close()
 
         Catch ex As Exception
             sHTML = "ERROR! " + ex.Message.ToString()
@@ -100,6 +101,7 @@ Public Class GetSource
         '通过响应内容流创建StreamReader对象，开始读取内容 
 
         Dim sTmp As String = myStreamReader.ReadToEnd()
+        wResp.Close()
         Return sTmp
     End Function
 

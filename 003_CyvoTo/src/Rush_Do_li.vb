@@ -31,6 +31,8 @@ Public Class Rush_Do_li
     Private ApiKey As String = ""
     'PH的Id
     Private ReId As String = ""
+    '注册请求已发送
+    Private Rushed As Boolean = False
 
     Private Sub Doth_ReDoinfo(ByVal d As CyvoTo.D_info)
         If d.DoStaStr = "不可抢注" Then
@@ -42,6 +44,11 @@ Public Class Rush_Do_li
         ElseIf d.IsReg = "已被注册" Then
             RaiseEvent RunEvent("域名：" & d.Dname & "可以进行抢注，程序正进行该域名高速监听  " & Now())
         Else
+            ' One registration a name: checks still under way when it is sent answer free too.
+            SyncLock Me
+                If Rushed Then Exit Sub
+                Rushed = True
+            End SyncLock
             RaiseEvent RunEvent("域名：" & d.Dname & "已经被删除，程序已发送注册请求到服务器  " & Now())
             Dim rush As New CyvoTo.DomainRegApi(d.Dname)
             ' RushApi 0 sends the registrar account, password and DO password. RushApi 1 sends
@@ -69,7 +76,7 @@ Public Class Rush_Do_li
     End Sub
 
     Private Sub rush_MyReturn(ByVal re As String)
-
+        RaiseEvent RunEvent("域名：" & DoName.Dname & " " & re & "  " & Now())
     End Sub
 
     '运行表序列

@@ -47,6 +47,7 @@ Public Class GetSource
             ' otherwise.
             Dim sReader As StreamReader = New StreamReader(myWebResponse.GetResponseStream)
             strHtml = sReader.ReadToEnd
+            myWebResponse.Close()
 
         Catch ex As Exception
             strHtml = "ERROR! " & ex.Message.ToString
@@ -88,6 +89,7 @@ Public Class GetSource
         ' The response is always decoded as GB2312, whatever the page declares.
         Dim sr As StreamReader = New StreamReader(myWebResponse.GetResponseStream, System.Text.Encoding.GetEncoding("GB2312"))   '读取响应的流
         Dim backstr As String = sr.ReadToEnd
+        myWebResponse.Close()
 
         Return backstr '字符串返回
     End Function
