@@ -76,7 +76,7 @@ Public Class Rush_Do_li
     End Sub
 
     Private Sub rush_MyReturn(ByVal re As String)
-        RaiseEvent RunEvent("域名：" & DoName.Dname & " " & re & "  " & Now())
+        RaiseEvent RunEvent("域名：" & DoName.Dname & " " & re)
     End Sub
 
     '运行表序列
