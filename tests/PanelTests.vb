@@ -74,4 +74,27 @@ Public Class PanelTests
             Assert.Equal("dns@baidu.cn", Rows(Panel)(1).Email)
         End Using
     End Sub
+
+    ''' <summary>Whether a control draws dark pixels (text) in Area.</summary>
+    Private Shared Function Inked(ByVal Drawn As Control, ByVal Area As Rectangle) As Boolean
+        Using Shot As New Bitmap(Drawn.Width, Drawn.Height)
+            Drawn.DrawToBitmap(Shot, New Rectangle(0, 0, Drawn.Width, Drawn.Height))
+            Return Enumerable.Range(Area.Left, Area.Width).Any(Function(x) Enumerable.Range(Area.Top, Area.Height).Any(Function(y) Shot.GetPixel(x, y).GetBrightness() < 0.3))
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub GridDrawsChineseCellsAndItsSaveLink()
+        Using Main As New DrasaRo.MainForm
+            Main.Show()
+            Dim Grid As RenteRix.GridView = Part(MainWindowTests.ClickMenu(Main, "单个域名查询"), "GridView1")
+            Grid.AddValue(New D_info("baidu.com") With {.IsReg = "已被注册", .Action = "无法注册"})
+            Application.DoEvents()
+            Dim Table As DataGridView = Part(Grid, "MyTable")
+            Dim Link As LinkLabel = Part(Grid, "LinkLabel1")
+            Dim Cell As Rectangle = Table.GetCellDisplayRectangle(2, 0, False)
+            Assert.True(Inked(Table, Cell), "是否注册 cell")
+            Assert.True(Inked(Link, Link.ClientRectangle), "保存 link")
+        End Using
+    End Sub
 End Class
