@@ -7,7 +7,7 @@ Public Class MainWindowTests
     ''' </summary>
     Friend Shared Function ClickMenu(ByVal Main As DrasaRo.MainForm, ByVal Title As String) As Control
         Dim Menu As RenteRix.LeftMenu = Main.Controls.OfType(Of RenteRix.LeftMenu).Single()
-        Dim Rows As List(Of CyvoTo.LeftMenuLi) = GetType(RenteRix.LeftMenu).GetField("MenuList", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Menu)
+        Dim Rows As List(Of CyvoTo.LeftMenuLi) = Part(Menu, "MenuList")
         Dim Row As Integer = Rows.FindIndex(Function(r) r._Title = Title)
         Dim Over As New Point(20, CInt((Row + 0.5) * Menu.Height / Rows.Count))
         Cursor.Position = Menu.PointToScreen(Over)

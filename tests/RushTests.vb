@@ -23,11 +23,16 @@ Public Class RushTests
 
     ''' <summary>
     ''' Hands a name that WHOIS reports free to a queued rush entry, as its check does once the
-    ''' deletion window opens, and returns the registration line the stand-in logged for it.
+    ''' deletion window opens.
     ''' </summary>
-    Private Function RushFree(ByVal Entry As Rush_Do_li, ByVal Name As String) As String
+    Private Shared Sub ReportFree(ByVal Entry As Rush_Do_li, ByVal Name As String)
         Dim Free As New D_info(Name) With {.IsReg = "未被注册", .DoStaStr = "可以抢注"}
         GetType(Rush_Do_li).GetMethod("Doth_ReDoinfo", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Entry, {Free})
+    End Sub
+
+    ''' <summary>Reports Name free to Entry and returns the registration line the stand-in logged for it.</summary>
+    Private Function RushFree(ByVal Entry As Rush_Do_li, ByVal Name As String) As String
+        ReportFree(Entry, Name)
         Dim Log As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "run", "registrations.txt")
         Dim Line As String = Nothing
         Assert.True(WaitFor(Function()
@@ -63,7 +68,7 @@ Public Class RushTests
             ' The checks run five a second, so a second one finds the name free before the first
             ' registration is answered.
             For Each Check As Integer In {1, 2}
-                GetType(Rush_Do_li).GetMethod("Doth_ReDoinfo", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Entry, {New D_info(Name) With {.IsReg = "未被注册", .DoStaStr = "可以抢注"}})
+                ReportFree(Entry, Name)
             Next
         Next
         Assert.True(WaitFor(Function()
