@@ -30,9 +30,8 @@ Public Class RushTests
         GetType(Rush_Do_li).GetMethod("Doth_ReDoinfo", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Entry, {Free})
     End Sub
 
-    ''' <summary>Reports Name free to Entry and returns the registration line the stand-in logged for it.</summary>
-    Private Function RushFree(ByVal Entry As Rush_Do_li, ByVal Name As String) As String
-        ReportFree(Entry, Name)
+    ''' <summary>The registration line the stand-in logged for Name.</summary>
+    Private Function Registered(ByVal Name As String) As String
         Dim Log As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "run", "registrations.txt")
         Dim Line As String = Nothing
         Assert.True(WaitFor(Function()
@@ -46,14 +45,48 @@ Public Class RushTests
     Public Sub ResellerRushSendsTheTypedIdsAndKey()
         Dim Name As String = "r" & Now.Ticks & ".com"
         Dim Entry As New Rush_Do_li(Name, 1) With {._Reid = "7001", ._ApiKey = "key-9", ._Userid = "cust-5", ._ComId = "com-3", ._CnId = "cn-4"}
-        Assert.Equal(Name & "|httpapi.com|7001|key-9|cust-5|com-3", RushFree(Entry, Name))
+        ReportFree(Entry, Name)
+        Assert.Equal(Name & "|httpapi.com|7001|key-9|cust-5|com-3", Registered(Name))
     End Sub
 
+    ''' <summary>
+    ''' Lists Name alone in RushDomainList.csv and presses a rush panel's 开始 with the clock of a
+    ''' zone where it is now 02:xx, inside the window of .com names; returns the registration line.
+    ''' </summary>
+    Private Function RushFromPanel(ByVal Panel As Control, ByVal Name As String) As String
+        File.Delete(Path.Combine(Program, "RushDomainList.csv"))
+        Call New Text(Program & "\RushDomainList.csv", Name).WriteFile()
+        If Date.UtcNow.Minute = 59 Then Threading.Thread.Sleep((61 - Date.UtcNow.Second) * 1000)
+        Dim Zone As String = Environment.GetEnvironmentVariable("TZ")
+        Dim Hours As Integer = (26 - Date.UtcNow.Hour) Mod 24
+        If Hours > 14 Then Hours -= 24
+        Environment.SetEnvironmentVariable("TZ", "Etc/GMT" & If(Hours > 0, "-", "+") & Math.Abs(Hours))
+        TimeZoneInfo.ClearCachedData()
+        Try
+            Handle(Panel, "MyButton1_Click")
+            Return Registered(Name)
+        Finally
+            Environment.SetEnvironmentVariable("TZ", Zone)
+            TimeZoneInfo.ClearCachedData()
+        End Try
+    End Function
+
     <Fact>
-    Public Sub AgentRushSendsTheTypedAccount()
+    Public Sub RushPanelsSendTheTypedAccountOrTheDefaultDomainPassword()
+        ' Not closed: the panels' rush entries go on logging to them after the test.
+        Dim Host As New Form
+        Dim Typed As New DrasaRo.RushApp With {._IsVip = True}
+        Dim Untouched As New DrasaRo.RushApp With {._IsVip = True}
+        Dim Plain As New DrasaRo.RushDo With {._IsLog = True}
+        Host.Controls.AddRange({Typed, Untouched, Plain})
+        Host.Show()
+        Part(Typed, "TextBox1")._Text = "agent"
+        Part(Typed, "TextBox2")._Text = "secret"
+        Part(Typed, "DOMAIN_PASSWORD")._Text = "dp"
         Dim Name As String = "a" & Now.Ticks & ".com"
-        Dim Entry As New Rush_Do_li(Name, 0) With {._Userid = "agent", ._Password = "secret", ._DoPassword = "dp"}
-        Assert.Equal(Name & "|chaojizhan.com|agent|secret|dp", RushFree(Entry, Name))
+        Assert.Equal(Name & "|chaojizhan.com|agent|secret|dp", RushFromPanel(Typed, Name))
+        Assert.EndsWith("|12345678", RushFromPanel(Untouched, "u" & Now.Ticks & ".com"))
+        Assert.EndsWith("|12345678", RushFromPanel(Plain, "p" & Now.Ticks & ".com"))
     End Sub
 
     <Fact>

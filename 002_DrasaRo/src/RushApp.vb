@@ -76,7 +76,7 @@ Public Class RushApp
     End Sub
     Private Sub T_ReturnList(ByVal L As List(Of String))
         RushList = L
-        Dim Rd As CyvoTo.Rush_Domain = New CyvoTo.Rush_Domain(L) With {._RushApi = 0, ._Userid = TextBox1._Text, ._Password = TextBox2._Text, ._DoPassword = DOMAIN_PASSWORD._Text}
+        Dim Rd As CyvoTo.Rush_Domain = New CyvoTo.Rush_Domain(L) With {._RushApi = 0, ._Userid = TextBox1._Text, ._Password = TextBox2._Text, ._DoPassword = IIf(DOMAIN_PASSWORD._Text = DOMAIN_PASSWORD._defaultTxt, "12345678", DOMAIN_PASSWORD._Text)}
         AddHandler Rd.MyEvent, AddressOf Rd_MyEvent
         AddHandler Rd.RunEvent, AddressOf Rd_RunEvent
         Dim Cal As System.Threading.Thread = New System.Threading.Thread(AddressOf Rd.RunRush)

@@ -107,7 +107,7 @@ Public Class RushDo
     ''' </summary>
     Private Sub T_ReturnList(L As List(Of String))
         RushList = L
-        Dim Rd As New Rush_Domain(L) With {._DoPassword = TextBox1._Text}
+        Dim Rd As New Rush_Domain(L) With {._DoPassword = IIf(TextBox1._Text = TextBox1._defaultTxt, "12345678", TextBox1._Text)}
         AddHandler Rd.MyEvent, AddressOf Rd_MyEvent
         AddHandler Rd.RunEvent, AddressOf Rd_RunEvent
         Dim Rtd As New Threading.Thread(AddressOf Rd.RunRush)
