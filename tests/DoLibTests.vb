@@ -54,7 +54,7 @@ Public Class DoLibTests
         Dim Estimate As New DoPrice("baidu.com")
         AddHandler Estimate.Dprice, Sub(n, p) Price = p
         Estimate.GetPrice()
-        Assert.Equal("3264.00", Price)
+        Assert.Equal("10880.00", Price)
     End Sub
 
     <Fact>

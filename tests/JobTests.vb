@@ -179,7 +179,7 @@ Public Class JobTests
         Dim Quest As New D_Quest("baidu.com")
         AddHandler Quest.ReDoinfo, Sub(d) Priced = d
         Quest.GetPrice()
-        Assert.Equal("3626.67", Priced._Price)
+        Assert.Equal("10880.00", Priced._Price)
     End Sub
 
     <Fact>

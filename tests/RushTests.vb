@@ -51,14 +51,16 @@ Public Class RushTests
 
     ''' <summary>
     ''' Lists Name alone in RushDomainList.csv and presses a rush panel's 开始 with the clock of a
-    ''' zone where it is now 02:xx, inside the window of .com names; returns the registration line.
+    ''' zone where it is now 02:xx (03:xx from 27 March to 30 October), inside the window of .com
+    ''' names; returns the registration line.
     ''' </summary>
     Private Function RushFromPanel(ByVal Panel As Control, ByVal Name As String) As String
         File.Delete(Path.Combine(Program, "RushDomainList.csv"))
         Call New Text(Program & "\RushDomainList.csv", Name).WriteFile()
         If Date.UtcNow.Minute = 59 Then Threading.Thread.Sleep((61 - Date.UtcNow.Second) * 1000)
         Dim Zone As String = Environment.GetEnvironmentVariable("TZ")
-        Dim Hours As Integer = (26 - Date.UtcNow.Hour) Mod 24
+        Dim Summer As Boolean = Today >= DateSerial(Today.Year, 3, 27) And Today < DateSerial(Today.Year, 10, 30)
+        Dim Hours As Integer = (If(Summer, 27, 26) - Date.UtcNow.Hour) Mod 24
         If Hours > 14 Then Hours -= 24
         Environment.SetEnvironmentVariable("TZ", "Etc/GMT" & If(Hours > 0, "-", "+") & Math.Abs(Hours))
         TimeZoneInfo.ClearCachedData()

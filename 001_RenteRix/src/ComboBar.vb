@@ -32,6 +32,9 @@ Public Class ComboBar
         End Get
         Set(ByVal value As List(Of String))
             AllData = value
+            ' A new list starts with nothing chosen and the thumb at the top.
+            SelectLi.Clear()
+            Bar.Y = MinHeight
             If AllData.Count > 0 Then
                 ' The thumb shrinks as the list grows and never goes below BarMin. Example with 20
                 ' rows: track 288, content 560, so (288-32)*288/560+32 ≈ 163.7.
@@ -176,6 +179,7 @@ Public Class ComboBar
             ' Sized to the measured text plus 30 px, because it is drawn at x=5 and later clipped
             ' to Width - MinHeight.
             SelectBg = New Bitmap(Measured.Width + 30, Measured.Height, Imaging.PixelFormat.Format32bppArgb)
+            grap.Dispose()
             grap = Graphics.FromImage(SelectBg)
             Dim RectStr0 As New Rectangle(5, 0, SelectBg.Width, SelectBg.Height)
             grap.DrawString(SelectStr, FenmetraFont, BrushBlack, RectStr0, stringFormat)
@@ -228,7 +232,7 @@ Public Class ComboBar
                 ' Thumb fraction times hidden rows gives the first visible row, and the click
                 ' offset adds to it. Example: thumb at top and e.Y=100 gives Int(68/28)=2.
                 Num = Int((Bar.Y - MinHeight) / (MaxHeight - MinHeight - Bar.Height) * (AllData.Count - (MaxHeight - MinHeight) / LiHeight) + (e.Y - MinHeight) / LiHeight)
-                If Num >= 0 Then
+                If Num >= 0 And Num < AllData.Count Then
                     Dim Select0 As Boolean = False
                     ' Toggle: a row already chosen is removed, any other row is appended. So this
                     ' path never adds a duplicate index.
@@ -309,9 +313,10 @@ Public Class ComboBar
     Private Sub ComboBox_MouseMove(sender As Object, e As MouseEventArgs) Handles Me.MouseMove
         If BarPicX = 40 Then
             Bar.Y = e.Y - BarMouseY
-            ' Keeps the thumb inside the track, between MinHeight and MaxHeight - Bar.Height.
-            If Bar.Y < MinHeight Then Bar.Y = MinHeight
+            ' Keeps the thumb inside the track, between MinHeight and MaxHeight - Bar.Height; a
+            ' thumb taller than the track stays at its top.
             If Bar.Y > MaxHeight - Bar.Height Then Bar.Y = MaxHeight - Bar.Height
+            If Bar.Y < MinHeight Then Bar.Y = MinHeight
             DrawNow()
         End If
     End Sub
@@ -324,8 +329,8 @@ Public Class ComboBar
         Else 'Moved Up
             Bar.Y -= 20 * (MaxHeight - MinHeight) / (AllData.Count * LiHeight)
         End If
-        If Bar.Y < MinHeight Then Bar.Y = MinHeight
         If Bar.Y > MaxHeight - Bar.Height Then Bar.Y = MaxHeight - Bar.Height
+        If Bar.Y < MinHeight Then Bar.Y = MinHeight
         DrawNow()
     End Sub
     Private Sub ComboBox_MouseHover(sender As Object, e As System.EventArgs) Handles Me.MouseHover

@@ -23,6 +23,7 @@ Public Class ComboBox
         End Get
         Set(ByVal value As List(Of String))
             AllData = value
+            SelectLi.Clear() '新的列表没有选择
             Setting()
         End Set
     End Property
@@ -159,6 +160,7 @@ Public Class ComboBox
             ' Sized to the joined text plus 30, so it can be wider than the header. MouseMove then
             ' pans it sideways.
             SelectBg = New Bitmap(CInt(ss.Width + 30), CInt(ss.Height), PixelFormat.Format32bppArgb)
+            g.Dispose()
             g = Graphics.FromImage(SelectBg)
             Dim MRect As New Rectangle(5, 0, SelectBg.Width, SelectBg.Height)
             g.DrawString(SelectStr, NormalFont, NormalBrush, MRect, sf)

@@ -176,12 +176,15 @@ Public Class GridView
     '由外部编辑值
     Public Sub EditValue(ByVal d As CyvoTo.D_info)
         Try
-            ' An entry already in a tab is replaced in place. A missing one is added only to the
-            ' status tab whose text matches, and never to tab 0.
+            ' An entry already in a tab is replaced in place, and leaves a status tab whose text no
+            ' longer matches. A missing one is added only to the status tab whose text matches, and
+            ' never to tab 0.
+            Dim Status() As String = {"", "已被注册", "未被注册", "获取超时"}
             For i As Integer = 0 To Tabs.Count - 1
                 Dim id As Integer = Tabs.Item(i).FindIndex(Function(ByVal x As CyvoTo.D_info) x.Dname = d.Dname)
                 If id >= 0 Then
                     Tabs.Item(i).Item(id) = d '找到了改变值就行
+                    If i >= 1 And i <= 3 AndAlso d.IsReg <> Status(i) Then Tabs.Item(i).RemoveAt(id)
                 Else
                     ' Tabs 1 to 3 are only reached when _TabLi set that many titles. With fewer,
                     ' no status tab is filled.
@@ -207,6 +210,8 @@ Public Class GridView
                 Dim id As Integer = Tabs.Item(i).FindIndex(Function(ByVal x As CyvoTo.D_info) x.Dname = d.Dname)
                 If id >= 0 Then
                     Tabs.Item(i).Item(id) = d '找到了改变值就行
+                    ' A status tab whose rule the entry no longer meets lets it go.
+                    If (i = 1 And d.DoStaStr <> "可以抢注") Or (i = 2 And d.DoStaStr <> "不可抢注") Or (i = 3 And d.IsReg <> "获取超时") Then Tabs.Item(i).RemoveAt(id)
                 Else
                     Select Case i
                         Case 1
@@ -389,6 +394,7 @@ Public Class GridView
 
             ' The bitmap is rebuilt at the control's current size on every call. That is why
             ' Resize calls DrawTab.
+            Dim OldBg As Image = TabBg
             TabBg = New Bitmap(Me.Width, Me.Height, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
             Dim g As Graphics = Graphics.FromImage(TabBg)
 
@@ -401,11 +407,12 @@ Public Class GridView
                 Dim myBrush As SolidBrush = New SolidBrush(Color.FromArgb(130, 193, 255))
                 g.FillRectangle(myBrush, New Rectangle(0, 0, Me.Width, 32))
 
-
+                myBrush.Dispose()
                 myBrush = New SolidBrush(Color.FromArgb(255, 255, 255))
                 ' The current tab is painted white. For example, tab 2 with TabWidth 150 fills x
                 ' 301 to 449 and y 1 to 31, leaving a 1-pixel edge of the blue strip.
                 g.FillRectangle(myBrush, New Rectangle(NowTabId * TabWidth + 1, 1, TabWidth - 1, 31))
+                myBrush.Dispose()
 
                 '画Text
                 For i As Integer = 0 To TabLi.Count - 1
@@ -424,6 +431,9 @@ Public Class GridView
 
             BackgroundImage = TabBg
             BackgroundImageLayout = ImageLayout.Tile '让背景图像以左上角开始不断铺满整个控件
+            ' What this drawing made, and the picture it replaces, are let go.
+            g.Dispose() : drawFont.Dispose() : drawBrush.Dispose() : Border_Line.Dispose() : Select_Sou.Dispose()
+            If OldBg IsNot Nothing Then OldBg.Dispose()
         Catch ex As Exception
 
         End Try
@@ -484,9 +494,8 @@ Public Class GridView
                 Case "无法抢注"
                     MsgBox("当前域名无法抢注", MsgBoxStyle.OkCancel, "警告提示")
                 Case "删除数据"
-                    ' The row index is applied to tab 0, so it matches the clicked entry only
-                    ' while tab 0 is shown.
-                    Tabs.Item(0).RemoveAt(e.RowIndex)
+                    ' The row index is applied to the tab that is shown.
+                    Tabs.Item(NowTabId).RemoveAt(e.RowIndex)
                     MyTable.RowCount = MyTable.RowCount - 1
                     Dim UnFollow As New CyvoTo.MyReplace
                     UnFollow._File = Application.StartupPath & "\RushDomainList.csv"

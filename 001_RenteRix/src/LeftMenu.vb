@@ -92,7 +92,7 @@ Public Class LeftMenu
                     g.DrawImage(MenuBg, q, Prect, GraphicsUnit.Pixel)
 
                     Prect = New Rectangle(6, Spos + 6, 6, 6)
-                    q = New Rectangle(0, Nheight * i + 6, w - 4, h - 12)
+                    q = New Rectangle(0, Nheight * i + 6, w - 4, Nheight - 12)
                     g.DrawImage(MenuBg, q, Prect, GraphicsUnit.Pixel)
 
                     Prect = New Rectangle(55, Spos + 55, 6, 6)

@@ -21,8 +21,9 @@ Public Class TextBtn
         Set(ByVal value As String)
             Dstr = value
             ' Consecutive spaces give empty entries, and each entry still gets its own rectangle.
-            ' Nothing redraws here, so a new string only shows after the next Resize.
+            ' The words are laid out again at once, as a Resize does.
             s = Strings.Split(Dstr, " ")
+            TextBtn_Resize(Me, EventArgs.Empty)
         End Set
     End Property
     Private Sub TextBtn_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load

@@ -29,7 +29,7 @@ Partial Class remember
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.Color.White
-        Me.BackgroundImage = Global.RenteRix.My.Resources.Resources.toggle_on
+        Me.BackgroundImage = Global.RenteRix.My.Resources.Resources.toggle_off
         Me.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.Name = "remember"
         Me.Size = New System.Drawing.Size(265, 71)

@@ -7,6 +7,7 @@ Public Class Baidu
     Dim temi As Integer = 0
     '百度词库专用-----------------------------------------------------
     Dim MaxId As Integer = 10000000
+    Dim NowFind As CyvoTo.Baike '正在运行的搜索
     Dim IsVip As Boolean = False
     Dim IsLog As Boolean = False
     Public Property _IsVip() As Boolean
@@ -150,8 +151,11 @@ Public Class Baidu
             AddHandler newFind.Return_Words, AddressOf newFind_Return_Words
             AddHandler newFind.Return_Doinfo, AddressOf newFind_Return_Doinfo
             AddHandler newFind.Return_Exit, AddressOf newFind_Return_Exit
-            ' Set before the thread starts so run sees it on entry.
+            ' Set before the thread starts so run sees it on entry. A search still running is
+            ' stopped first.
             newFind.nowRun = True
+            If NowFind IsNot Nothing Then NowFind.nowRun = False
+            NowFind = newFind
 
             Dim Tests As New Threading.Thread(AddressOf newFind.run)
             Tests.Start()

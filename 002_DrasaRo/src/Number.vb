@@ -221,8 +221,10 @@ Public Class Number
                             MyRule._AppIsRun = True
                             MyDelegate = New ThreadStart(AddressOf MyRule.AllRun)
                             MyThread = New Thread(MyDelegate)
-                            MyThread.Start()
+                            ' A background thread ends with the window.
+                            MyThread.IsBackground = True
                             AddHandler MyRule.ReturnDo, AddressOf MyRule_ReturnDo '添加监听事件
+                            MyThread.Start()
                             MyButton1.TextStr = "结束"
                         End If
                     Else

@@ -217,6 +217,9 @@ Public Class Pinyin
             Exit Sub
         End If
 
+        ' A run still going is stopped before the new one starts.
+        GR._Isrun = False
+        If MyRule IsNot Nothing Then MyRule._AppIsRun = False
         If StrTyp = PyTyp._KeyCode Or StrTyp = PyTyp._FullFixed Then
             ' The pattern box is single-choice, so removing commas leaves just the one chosen
             ' pattern.
@@ -257,9 +260,9 @@ Public Class Pinyin
             MyRule._AppIsRun = True
             MyDelegate = New ThreadStart(AddressOf MyRule.AllRun)
             MyThread = New Thread(MyDelegate)
+            AddHandler MyRule.ReturnDo, AddressOf MyRule_MyEvent
 
             MyThread.Start()
-            AddHandler MyRule.ReturnDo, AddressOf MyRule_MyEvent
 
         End If
     End Sub

@@ -200,8 +200,8 @@ Public Class ReadyDel
         ' The button caption is the only record of whether a search is running. Its two values
         ' switch between start and stop.
         If MyButton1.TextStr = "检索" Then
-            MyButton1.TextStr = "结束"
             If ComboBox1.IsSelect AndAlso ComboBox2.IsSelect AndAlso ComboBox3.IsSelect AndAlso ComboBox4.IsSelect Then
+                    MyButton1.TextStr = "结束"
                     Me.SetDoCom = ComboBox4._SelectStr
                     Me.SetDoTyp = ComboBox3._SelectStr
                     Me.SetDoDat = ComboBox1._SelectStr
@@ -279,7 +279,8 @@ Public Class ReadyDel
         Select Case stag
             Case "Downed"
                 ' Each run creates a new Text, so the stop flag set by the button reaches the
-                ' latest filter only.
+                ' latest filter only. A download that ends after the stop starts no filter.
+                If MyButton1.TextStr = "检索" Then Exit Select
                 GetTxt = New CyvoTo.Text(TxtPath & "\" & file, "")
                 GetTxt._StrLen = DoLen(SetDolen)
                 ' The suffix is lowercased before being passed to the filter, for example "COM"

@@ -141,6 +141,8 @@ Public Class ReplaceDo
 
     Private Sub MyButton1_Click(sender As Object, e As EventArgs) Handles MyButton1.Click
         Dim tupArr As Array = Split(TextBox1._Text, "*")
+        ' Input that TextBox1_Change refused has no row for each "*" and is refused again.
+        If UBound(tupArr) > Lt.Count Then MsgBox("最多不得超过五个*，请检查你的输入") : Exit Sub
         Dim re As String = ""
         Dim rs As String = ""
 
@@ -191,9 +193,11 @@ Public Class ReplaceDo
                     FordFn._AppIsRun = True
                     MyDelegate = AddressOf MyRule.AllRun
                     MyThread = New Thread(MyDelegate)
-                    MyThread.Start()
+                    ' A background thread ends with the window.
+                    MyThread.IsBackground = True
                     AddHandler MyRule.MyEvent, AddressOf MyRule_MyEvent
                     AddHandler MyRule.ReturnDo, AddressOf MyRule_ReturnDo
+                    MyThread.Start()
 
                     MyButton1.TextStr = "结束"
                 End If

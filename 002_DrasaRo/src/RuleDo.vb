@@ -99,9 +99,9 @@ Public Class RuleDo
                 MyRule._AppIsRun = True
                 MyDelegate = New System.Threading.ThreadStart(AddressOf MyRule.NewRun)
                 MyThread = New System.Threading.Thread(MyDelegate)
-                MyThread.Start()
                 AddHandler MyRule.MyEvent, AddressOf MyRule_MyEvent
                 AddHandler MyRule.ReturnDo, AddressOf MyRule_ReturnDo
+                MyThread.Start()
                 MyButton1.TextStr = "结束"
             End If
         Else

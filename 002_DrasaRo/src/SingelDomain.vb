@@ -120,9 +120,9 @@ Public Class SingelDomain
                 Me.MyDelegate = New ThreadStart(AddressOf Me.MyRule.AllRun)
 
                 Me.MyThread = New Thread(Me.MyDelegate)
-                Me.MyThread.Start()
                 AddHandler Me.MyRule.MyEvent, AddressOf MyRule_MyEvent
                 AddHandler Me.MyRule.ReturnDo, AddressOf MyRule_ReturnDo
+                Me.MyThread.Start()
                 Me.MyButton1.TextStr = "结束"
             Else
                 ' Stopping only clears _AppIsRun; the thread is neither aborted nor joined here.

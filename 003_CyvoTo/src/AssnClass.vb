@@ -91,15 +91,17 @@ Public Class assnClass
             Exit Sub
         End If
         ' Matches longer than 10 characters are dropped.
-        If Len(re) <= 10 Then TempList.Add(re)
+        If Len(re) <= 10 Then
+            SyncLock TempList : TempList.Add(re) : End SyncLock
+        End If
     End Sub
     Private Sub ReList()
         While ThIsRun
             Dim NowTime As Date = Now
             Try
                 If TempList.Count > 0 Then
-                    Dim lstr As String = TempList(0).ToString
-                    TempList.Remove(lstr)
+                    Dim lstr As String
+                    SyncLock TempList : lstr = TempList(0).ToString : TempList.Remove(lstr) : End SyncLock
                     For Each str As String In TmpList
                         ' TmpList keeps every word ever dispatched, so each word is checked at
                         ' most once. A duplicate skips the sleep and leaves OldTime unchanged.

@@ -174,6 +174,7 @@ Public Class Baike
         ' calls to run. It is raised before the check, so a non-member gets 49 requests before the
         ' exit.
         For I As Integer = 0 To MaxId
+            If Not nowRun Then Exit For
             vipRun += 1 '非会员运行到，最大值退出
             If Not IsVip Then
                 If vipRun = 50 Then
@@ -228,13 +229,16 @@ Public Class Baike
     ''' <param name="Str"></param>
     ''' <remarks></remarks>
     Private Sub AddList(ByVal Str As Integer)
-        ' A linear scan keeps ListId free of duplicates, so each id is crawled once.
-        For I As Long = 0 To ListId.Count - 1
-            If ListId(I) = Str Then
-                Exit Sub
-            End If
-        Next
-        ListId.Add(Str)
+        ' A linear scan keeps ListId free of duplicates, so each id is crawled once. The pool
+        ' threads that report ids take turns here.
+        SyncLock ListId
+            For I As Long = 0 To ListId.Count - 1
+                If ListId(I) = Str Then
+                    Exit Sub
+                End If
+            Next
+            ListId.Add(Str)
+        End SyncLock
     End Sub
     ''' <summary>
     ''' 运行抓录，去内部目录id数据库调动去抓录
@@ -277,6 +281,7 @@ Public Class Baike
     ''' <remarks></remarks>
     Private Sub OrdFind()
         For I As Integer = 0 To MaxId
+            If Not nowRun Then Exit For
             vipRun += 1 '非会员运行到，最大值退出
             If Not IsVip Then
                 If vipRun = 50 Then

@@ -144,7 +144,7 @@ Public Class CSysXML
             Return XmlElement.InnerText.ToString
         Catch ex As Exception
             MsgBox(ex.Message.ToString)
-            XML_Insert(node, element, "", "", "")
+            XML_Insert("//" & node, element, "", "", "")
             Return "$"
         End Try
 

@@ -71,9 +71,8 @@ Public Class D_Quest
                 Dim numBytesRead As Integer = netStream.Read(bytes, 0, CInt(tcpClient.ReceiveBufferSize))
 
                 While True
-                    ' Any read under 64 bytes ends the loop, including the 0 returned once the
-                    ' server closes.
-                    If numBytesRead < 64 Then
+                    ' The 0 returned once the server closes ends the loop.
+                    If numBytesRead < 1 Then
 
                         Exit While
                     End If
@@ -123,7 +122,7 @@ Public Class D_Quest
                 Dim numBytesRead As Integer = netStream.Read(bytes, 0, CInt(tcpClient.ReceiveBufferSize))
 
                 While True
-                    If numBytesRead < 64 Then
+                    If numBytesRead < 1 Then
 
                         Exit While
                     End If
@@ -507,11 +506,11 @@ out:    RaiseEvent ReDoinfo(DoName)
             ' Example: 40,000 hits give 5000. With tag "CN" that is scaled by 3/5 to 3000, shown
             ' as "3000.00".
             Dim No As Double = re.Replace(",", "") / 8
-            If tag = "COM" Then
+            If UCase(tag) = "COM" Then
                 No = No
-            ElseIf tag = "CN" Then
+            ElseIf UCase(tag) = "CN" Then
                 No = No * (3 / 5)
-            ElseIf tag = "NET" Then
+            ElseIf UCase(tag) = "NET" Then
                 No = No * (1 / 2)
             ElseIf InStr(tag, ".") <> 0 Then
                 No = No * (1 / 5)

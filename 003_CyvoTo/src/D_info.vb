@@ -252,7 +252,7 @@ Public Class D_info
         Pfix = Left(Dname, InStr(Dname, ".") - 1)
         ' Takes the text after the last dot, e.g. "abc.com": 7 - 4 = 3 characters, "com".
         Sfix = Right(Dname, Len(Dname) - InStrRev(Dname, ".", -1) + 1 - 1)
-        WhoSer = Left(Dname, Len(Dname) - InStr(Dname, "."))
+        WhoSer = Right(Dname, Len(Dname) - InStr(Dname, "."))
         Type = Dtype()
         ' Len of Nothing is 0, so a name without a dot gets length 0.
         DoLen = Len(Pfix)

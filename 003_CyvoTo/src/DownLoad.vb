@@ -27,10 +27,9 @@ Public Class DownLoad
         WebUrl = url
         FilePath = Path
         FileName = Fname
-        ' DiskPath is fixed here, so the fallback name below only changes the name reported in
-        ' DownPro.
-        DiskPath = FilePath & "\" & FileName
+        ' An empty name is taken from the end of the url, for the file and for DownPro.
         If FileName = "" Then FileName = Right(WebUrl, Len(WebUrl) - InStrRev(WebUrl, "/"))
+        DiskPath = FilePath & "\" & FileName
     End Sub
     Public Sub DownStar()
         ' AllowDown makes a blocking network request before the async download starts.
@@ -62,8 +61,8 @@ Public Class DownLoad
         RaiseEvent DownPro(FileName, "Downing", total, current, percentage)
     End Sub
     Private Sub myWebclient_DownloadFileCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs) Handles myWebclient.DownloadFileCompleted
-        ' This also fires on cancel or error. e is not read, so the same 1,1,1 is sent.
-        RaiseEvent DownPro(FileName, "Downed", 1, 1, 1) '完全成功下载文件时引發此事件
+        ' This also fires on cancel or error, which report "DownErr" instead of "Downed".
+        RaiseEvent DownPro(FileName, IIf(e.Cancelled Or e.Error IsNot Nothing, "DownErr", "Downed"), 1, 1, 1) '完全成功下载文件时引發此事件
     End Sub
 
 #Region "bb"
@@ -106,18 +105,18 @@ Public Class DownLoad
         Try
             finfo.FileType = URL.Substring(InStrRev(URL, ".") + 1, Len(URL) - InStrRev(URL, ".") - 1)
             finfo.FileName = URL.Substring(InStrRev(URL, "/") + 1, Len(URL) - InStrRev(URL, "/") - 1)
-            If URL.ToLower.StartsWith("http://") Then
+            If URL.ToLower.StartsWith("http://") Or URL.ToLower.StartsWith("https://") Then
                 Dim request As System.Net.HttpWebRequest = System.Net.HttpWebRequest.Create(URL)
                 request.MaximumAutomaticRedirections = 4
                 ' This limit is in kilobytes, so response headers are capped at 4 KB.
                 request.MaximumResponseHeadersLength = 4
                 request.Credentials = System.Net.CredentialCache.DefaultCredentials
                 ' The default method is GET. The response is closed right after reading
-                ' ContentLength, which drops the body.
+                ' ContentLength and Server, which drops the body.
                 Dim response As System.Net.HttpWebResponse = request.GetResponse()
                 finfo.FileSize = response.ContentLength
-                response.Close()
                 finfo.FileOther = response.Server
+                response.Close()
 
             ElseIf URL.ToLower.StartsWith("ftp://") Then
                 Dim ftprequest As System.Net.FtpWebRequest = System.Net.FtpWebRequest.Create(URL)

@@ -97,9 +97,10 @@ Public Class GetDoEmail
                 End If
             End If
 
-            ' Raising RunNum to 51 shows the message once; after that every result is dropped
-            ' without an "Edit" event.
+            ' The 50th result is shown and RunNum raised to 51 with the message once; after that
+            ' every result is dropped without an "Edit" event.
             If RunNum = 50 Then
+                RaiseEvent ReEmail("Edit", re)
                 RunNum += 1
                 RunStop = True
                 MsgBox("非VIP最多只能一次获取50个数据，请支持国产软件，请支持青山居士", MsgBoxStyle.OkOnly, "警告提示")

@@ -94,6 +94,7 @@ Public Class GetSource
         'Open the stream 
         postStream.Write(dataBytes, 0, dataBytes.Length)
         'Write the bytes (our data) to the outgoing POST body
+        postStream.Close()
         Dim wResp As HttpWebResponse = wReq.GetResponse()
         '获取HttpWebResponse对象 
 

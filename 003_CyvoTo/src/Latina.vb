@@ -166,6 +166,7 @@ Public Class Latina
           strPy = chongzuPY(strPy, "|" & string_item)
         End If
 
+        DataRes.Close()
         DataRes = Nothing
       Catch ex As Exception '未找到的字符处理
         Debug.Print(ex.Message.ToString)
@@ -173,6 +174,7 @@ Public Class Latina
       End Try
       i = i + 1
     Loop Until i > 100
+    Conn.Close()
     ' Duplicate readings are dropped and "||" runs left by empty pieces are collapsed. The result
     ' still starts with "|".
     RepTxt = ReplaceC(strPy)
@@ -328,17 +330,15 @@ Public Class Latina
 
       Try
         s_str = replaceRoman(item)
+        ' A paused item waits a second at a time until the pause ends or the run stops.
+        Do While rulePause And AppIsRun '检查是否暂停
+          Thread.Sleep(1000)
+          Debug.Print("MD5Y")
+        Loop
         ' AppIsRun starts as False, so nothing is checked until it is set.
         If Not AppIsRun Then
           Exit For
         Else
-          ' A paused item is passed over after a one-second wait and the loop moves to the next
-          ' item.
-          If rulePause Then '检查是否暂停
-            Thread.Sleep(1000)
-            Debug.Print("MD5Y")
-            Continue For
-          End If
           If IsCN(s_str) Then
             s_str = RepTxt(s_str)
             Dim Slist As Array, i, j As Integer

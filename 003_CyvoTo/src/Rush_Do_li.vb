@@ -155,8 +155,8 @@ Public Class Rush_Do_li
         Dim shiLingN As Boolean = False
         Dim ksR As Date = Year(Now) & "-" & "03-27" '0时
         Dim JsR As Date = Year(Now) & "-" & "10-30" '5时
-        Dim D0 As Long = DateDiff(DateInterval.Day, Now(), ksR)
-        Dim D1 As Long = DateDiff(DateInterval.Day, Now(), JsR)
+        Dim D0 As Long = DateDiff(DateInterval.Day, ksR, Now())
+        Dim D1 As Long = DateDiff(DateInterval.Day, JsR, Now())
         If D0 < 0 Then
             shiLingN = False
         ElseIf D1 < 0 Then

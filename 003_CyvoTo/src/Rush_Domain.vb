@@ -97,10 +97,13 @@ Public Class Rush_Domain
     ''' current at that moment.
     ''' </summary>
     Public Sub RunRush()
-        ' An exception here stops queuing the remaining domains and is not reported.
+        ' An exception here stops queuing the remaining domains and is not reported. The loop walks
+        ' a copy, since finished attempts leave RunList meanwhile.
         Try
-            For i As Integer = 0 To RunList.Count - 1
-                Dim temp As New Rush_Do_li(RunList(i).Dname, RushApi)
+            Dim Queue() As D_info
+            SyncLock RunList : Queue = RunList.ToArray() : End SyncLock
+            For i As Integer = 0 To Queue.Length - 1
+                Dim temp As New Rush_Do_li(Queue(i).Dname, RushApi)
                 temp._ApiKey = ApiKey
                 temp._CnId = CnID
                 temp._ComId = ComID
@@ -123,10 +126,10 @@ Public Class Rush_Domain
     End Sub
     ''' <summary>
     ''' Removes the first entry with the reported name. A name not in the list gives index -1, and
-    ''' RemoveAt throws.
+    ''' RemoveAt throws. Pool threads that report at once take turns.
     ''' </summary>
     Private Sub RunLI(ByVal D As String)
-        RunList.RemoveAt(RunList.FindIndex(Function(x As D_info) x.Dname = D))
+        SyncLock RunList : RunList.RemoveAt(RunList.FindIndex(Function(x As D_info) x.Dname = D)) : End SyncLock
         ' Reports the caller's list count as the total and how many entries are still pending.
         RaiseEvent MyEvent("数据进度：总数据（" & RushList.Count & "），可抢注（" & RunList.Count & "）")
     End Sub

@@ -42,11 +42,11 @@ Public Class Text
             StopRun = value
         End Set
     End Property
-    Public Property _FileValue As Integer
+    Public Property _FileValue As String
         Get
             Return FileValue
         End Get
-        Set(value As Integer)
+        Set(value As String)
             FileValue = value
         End Set
     End Property
@@ -163,12 +163,13 @@ Public Class Text
             ' Leading and trailing "|" are trimmed so the output has no blank first or last line.
             TmpStr = New MyReplace().TrimLR(TmpStr, "|")
             TmpStr = Replace(TmpStr, "|", vbCrLf)
-            ' The source is read, then deleted, then its content is written to CN<date>.txt under
-            ' the startup folder. A second run on the same name finds nothing to read.
-            System.IO.File.Delete(FileName)
+            ' The source is read, its content is written to CN<date>.txt under the startup folder,
+            ' then the source is deleted. A second run on the same name finds nothing to read. A
+            ' list that could not be written keeps its source and is not reported as done.
             Debug.Print("selectOK")
             Dim NewFileName As String = Application.StartupPath & "\待删域名列表\CN" & NewHead & ".txt"
-            CreatNewFile(NewFileName, TmpStr)
+            If CreatNewFile(NewFileName, TmpStr) <> "OK" Then Exit Sub
+            System.IO.File.Delete(FileName)
             RaiseEvent MyEvent("RunOver", NewHead)
         Catch ex As Exception
             Debug.Print(ex.ToString)
@@ -176,7 +177,7 @@ Public Class Text
     End Sub
 #End Region
 #Region "CreatTxt"
-    Public Sub CreatNewFile(ByVal Fname As String, ByVal Value As String)
+    Public Function CreatNewFile(ByVal Fname As String, ByVal Value As String) As String
         If FordFn.blnFileExist(Fname) = False Then
             Dim m As Integer, i As Integer
             Dim TmpStr As String
@@ -193,11 +194,11 @@ Public Class Text
                 i = i + 1
                 If i > 50 Then Exit Do
             Loop
-            writeNewtext(Fname, 2, Value)
+            Return writeNewtext(Fname, 2, Value)
         Else
-            writeNewtext(Fname, 2, Value)
+            Return writeNewtext(Fname, 2, Value)
         End If
-    End Sub
+    End Function
 #End Region
 #Region "<!--读取-->"
     Public Sub GetStrL()
@@ -245,6 +246,7 @@ Public Class Text
                 ' it.
                 Threading.Thread.Sleep(ThSleep)
             Loop Until TempStr Is Nothing
+            TempsMyTemp.Close()
             RaiseEvent MyEvent("RunOver", "")
         Catch ex As Exception
             Debug.Print(ex.ToString)
@@ -342,6 +344,7 @@ Public Class Text
                 End If
                 Threading.Thread.Sleep(ThSleep)
             Loop Until TempStr Is Nothing
+            TempsMyTemp.Close()
             RaiseEvent MyEvent("RunOver", "")
         Catch ex As Exception
             Debug.Print(ex.ToString)
@@ -416,8 +419,8 @@ Public Class Text
                 i = i + 1
                 If i > 50 Then Exit Do
             Loop
-            writetext(2)
-            RaiseEvent MyEvent("CreatFile", "OK")
+            ' A file that could not be written reports "Fail".
+            RaiseEvent MyEvent("CreatFile", IIf(writetext(2), "OK", "Fail"))
         Else
             ' An existing file is left untouched, and only the event reports it.
             RaiseEvent MyEvent("AppendFile", "OK")
@@ -502,7 +505,7 @@ Public Class Text
             sw = Nothing
             fs.Close()
             fs = Nothing
-            writeNewtext = "Fail"
+            writeNewtext = "OK"
         Catch ex As Exception
             writeNewtext = "Fail"
             ex = Nothing
@@ -538,7 +541,7 @@ Public Class Text
     '2创建文件
     '3打开文件
     '默认创建文件
-    Sub writetext(ByVal opi As Object)
+    Function writetext(ByVal opi As Object) As Boolean
         Try
             Dim filepaths As String
             Dim FileStreams As System.IO.FileStream
@@ -546,7 +549,7 @@ Public Class Text
             Dim wOpenFiles As System.IO.FileMode
             filepaths = FileName
             '判断误写
-            If filepaths = "" Then Exit Sub
+            If filepaths = "" Then Exit Function
             Select Case opi
                 Case 1
                     wOpenFiles = IO.FileMode.Append
@@ -565,10 +568,11 @@ Public Class Text
             FileStreams.Close()
             FileStreams = Nothing
             wOpenFiles = Nothing
+            Return True
         Catch ex As Exception
             ex = Nothing
         End Try
-    End Sub
+    End Function
 #End Region
 
 #End Region

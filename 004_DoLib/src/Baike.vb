@@ -124,9 +124,10 @@ Public Class Baike
     End Sub
 
     Private Sub RevFind()
-        ' Requests ids MaxId - i, so with MaxId 1000000 it goes from 1000000 down to 0; IsRun is
-        ' not checked here.
+        ' Requests ids MaxId - i, so with MaxId 1000000 it goes from 1000000 down to 0, until IsRun
+        ' is cleared.
         For i As Integer = 0 To Me.MaxId ' 倒序
+            If Not nowRun Then Exit For
             vipRun += 1
             ' vipRun is counted before the check and never reset, so the fifty-pass limit spans
             ' every mode run on this instance.
@@ -173,10 +174,12 @@ Public Class Baike
     ''' Keeps ids unique and in first-seen order, because LinRun walks the list by position.
     ''' </summary>
     Private Sub AddList(ByVal Str As Integer)
-        For i As Long = 0 To ListId.Count - 1
-            If ListId.Item(i) = Str Then Exit Sub
-        Next
-        ListId.Add(Str)
+        SyncLock ListId
+            For i As Long = 0 To ListId.Count - 1
+                If ListId.Item(i) = Str Then Exit Sub
+            Next
+            ListId.Add(Str)
+        End SyncLock
     End Sub
 
     Private Sub LinRun()
@@ -207,8 +210,9 @@ Public Class Baike
 
     Private Sub OrdFind()
 
-        ' Runs ids 0 to MaxId in order and stops only at the end or at the limit, not on IsRun.
+        ' Runs ids 0 to MaxId in order and stops at the end, at the limit or when IsRun is cleared.
         For i As Integer = 0 To Me.MaxId ' 正序
+            If Not nowRun Then Exit For
             vipRun += 1
             If Not IsVip AndAlso vipRun = 50 Then
                 RaiseEvent Return_Exit("Exit")

@@ -306,7 +306,7 @@ Public Class DoInfo
         ' dot only).
         Pfix = Left(Dname, InStr(Dname, ".") - 1)
         Sfix = Right(Dname, Len(Dname) - InStrRev(Dname, "."))
-        WhoSer = Left(Dname, Len(Dname) - InStr(Dname, "."))
+        WhoSer = Right(Dname, Len(Dname) - InStr(Dname, "."))
 
         ' Both derive from Pfix, so they must follow its assignment.
         Type = Dtype()

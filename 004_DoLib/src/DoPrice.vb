@@ -35,11 +35,11 @@ Public Class DoPrice
             ' If the count text is not found, MSum is "" and the division throws. Example:
             ' "1,600,000" gives 200000, and a CN suffix then gives 120000.
             Dim Money As Double = MSum.Replace(",", "") / 8
-            If i_hou = "COM" Then
+            If UCase(i_hou) = "COM" Then
                 Money = Money * 1
-            ElseIf i_hou = "CN" Then
+            ElseIf UCase(i_hou) = "CN" Then
                 Money = Money * 0.6
-            ElseIf i_hou = "NET" Then
+            ElseIf UCase(i_hou) = "NET" Then
                 Money = Money * 0.5
             Else
                 ' InStr returns a position, and any nonzero value counts as True, so a suffix with

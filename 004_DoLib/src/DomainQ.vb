@@ -37,9 +37,8 @@ Public Class DomainQ
                 ' bytes.
                 Dim b(tc.ReceiveBufferSize) As Byte
                 Dim numb As Integer = tStream.Read(b, 0, tc.ReceiveBufferSize)
-                ' Reading stops at the first read that returns fewer than 64 bytes, including 0
-                ' when the server closes the connection.
-                Do While numb >= 64
+                ' Reading stops at the 0 returned when the server closes the connection.
+                Do While numb > 0
                     WhoisRe += System.Text.Encoding.UTF8.GetString(b, 0, numb)
                     numb = tStream.Read(b, 0, tc.ReceiveBufferSize)
                 Loop
@@ -71,7 +70,7 @@ Public Class DomainQ
                 tStream.Write(d, 0, d.Length)
                 Dim b(tc.ReceiveBufferSize) As Byte
                 Dim numb As Integer = tStream.Read(b, 0, tc.ReceiveBufferSize)
-                Do While numb >= 64
+                Do While numb > 0
                     WhoisRe += System.Text.Encoding.UTF8.GetString(b, 0, numb)
                     numb = tStream.Read(b, 0, tc.ReceiveBufferSize)
                 Loop
@@ -93,7 +92,7 @@ Public Class DomainQ
             ' The search starts after the leading "|" of the match so it finds the closing "|".
             ' For "|com,whois.crsnic.net|" at p = 1, the next "|" is at 22, so pa = 21 and the
             ' server length is 21 - 2 - 3 = 16.
-            Dim pa As Integer = InStr((p + Len(DoName.Suffix)), WhoisTable, "|") - p
+            Dim pa As Integer = InStr((p + Len(DoName.Suffix)), WhoisTable & "|", "|") - p
             Dim wserver As String = Mid(WhoisTable, p + 2 + Len(DoName.Suffix), pa - 2 - Len(DoName.Suffix))
             Return (wserver)
         Else
@@ -107,8 +106,8 @@ Public Class DomainQ
             Dinfo = LCase(doWhoisQuery())
 
             ' For "wang" an empty reply is not treated as a timeout. It falls through and counts
-            ' as unregistered below.
-            If Dinfo = "" And DoName.Suffix <> "wang" Then
+            ' as unregistered below. The error sentinel is a timeout for every suffix.
+            If Dinfo = "servererr" Or (Dinfo = "" And DoName.Suffix <> "wang") Then
                 DoName.IsReg = "获取超时"
                 Return
             End If
@@ -152,7 +151,7 @@ Public Class DomainQ
 
         ' Unlike DoMainIsReg, an empty reply is a timeout for every suffix, and no event is raised
         ' then. This method has no exception handling and sets no price.
-        If Dinfo = "" Then
+        If Dinfo = "" Or Dinfo = "servererr" Then
             DoName.IsReg = "获取超时"
             Return
         End If
@@ -445,12 +444,12 @@ Public Class DomainQ
             ' becomes 6,000 for "CN", 5,000 for "NET", 2,000 for a suffix containing a dot, and
             ' 3,000 otherwise.
             Dim v As Double = CDbl(tempstr.Replace(",", "")) / 8
-            ' These comparisons are exact and case-sensitive.
-            If Ds = "COM" Then
+            ' The suffix is compared in upper case.
+            If UCase(Ds) = "COM" Then
                 v = v
-            ElseIf Ds = "CN" Then
+            ElseIf UCase(Ds) = "CN" Then
                 v = v * 0.6
-            ElseIf Ds = "NET" Then
+            ElseIf UCase(Ds) = "NET" Then
                 v = v * 0.5
             ElseIf InStr(Ds, ".") <> 0 Then
                 v = v * 0.2

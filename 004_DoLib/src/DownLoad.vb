@@ -23,20 +23,19 @@ Public Class DownLoad
     End Property
 
     ''' <summary>
-    ''' DiskPath is built from Fname as passed. The fallback below only changes the name reported in
-    ''' events.
+    ''' An empty Fname takes the name from the end of the url.
     ''' </summary>
     Public Sub New(ByVal url As String, ByVal Path As String, ByVal Fname As String) '传递 文件地址 存放目录 名称
         '创建时需要传入第三个参数
         WebUrl = url '文件路径
         FilePath = Path '存放目录
         FileName = Fname '文件名称
-        DiskPath = FilePath & "\" & FileName '路径
 
         '如果名称为空
         If FileName = "" Then
             FileName = Microsoft.VisualBasic.Right(WebUrl, Len(WebUrl) - InStrRev(WebUrl, "/")) '从路径中读出名称
         End If
+        DiskPath = FilePath & "\" & FileName '路径
     End Sub
 
     Public Sub DownStar() '开始下载 
@@ -75,9 +74,8 @@ Public Class DownLoad
     End Sub
 
     Private Sub myWebclient_DownloadFileCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs) Handles myWebclient.DownloadFileCompleted
-        ' Raised for every completion. e is not inspected, so cancelled or failed downloads also
-        ' report "Downed".
-        RaiseEvent DownPro(FileName, "Downed", 1, 1, 1) '表示已经下载完毕
+        ' A cancelled or failed download reports "DownErr" instead of "Downed".
+        RaiseEvent DownPro(FileName, IIf(e.Cancelled Or e.Error IsNot Nothing, "DownErr", "Downed"), 1, 1, 1) '表示已经下载完毕
     End Sub
 
     Private Function GetFolderSize(ByVal DirPath As String, Optional ByVal IncludeSubFolders As Boolean = True) As Long '获取文件夹的信息
@@ -124,7 +122,7 @@ Public Class DownLoad
         Try
             functiontemp.FileType = URL.Substring(InStrRev(URL, ".") + 1, Len(URL) - InStrRev(URL, ".") - 1) '读信息
             functiontemp.FileName = URL.Substring(InStrRev(URL, "/") + 1, Len(URL) - InStrRev(URL, "/") - 1) '读信息
-            If URL.ToLower.StartsWith("http://") Then '判断是否是 web
+            If URL.ToLower.StartsWith("http://") Or URL.ToLower.StartsWith("https://") Then '判断是否是 web
                 Dim MyWebReq As HttpWebRequest = WebRequest.Create(URL)
                 ' MaximumResponseHeadersLength is measured in kilobytes, so headers are limited to
                 ' 4 KB.
@@ -133,8 +131,8 @@ Public Class DownLoad
                 MyWebReq.Credentials = CredentialCache.DefaultCredentials
                 Dim MyWebResp As HttpWebResponse = MyWebReq.GetResponse
                 functiontemp.FileSize = MyWebResp.ContentLength '读信息
-                MyWebResp.Close()
                 functiontemp.FileOther = MyWebResp.Server
+                MyWebResp.Close()
             ElseIf URL.ToLower.StartsWith("ftp://") Then '评断是否是ftp
                 Dim ftpRequest As FtpWebRequest = WebRequest.Create(URL) '评断是不是 
 

@@ -146,11 +146,13 @@ Public Class Latina
           ' An unknown character stays as its own alternative, and GetDoList later strips it out.
           reStr = chongzuPY(reStr, "|" & str1)
         End If
+        SqlDr.Close()
         SqlDr = Nothing
       Catch ex As Exception
       End Try
       l = l + 1
     Loop
+    Conn.Close()
     ' Removes duplicate alternatives, which can arise when characters share a reading, then
     ' collapses empty entries.
     Dim re As Object = ReplaceC(reStr)
@@ -262,13 +264,12 @@ Public Class Latina
     For Each NTi As String In NTL.Distinct
       Try
         LetmDo = replaceRoman(NTi)
+        ' While paused, the word waits a second at a time until the pause ends or the run stops.
+        Do While rulePause = True And AppIsRun
+          Thread.Sleep(1000)
+        Loop
         ' Stopping takes effect between words, so checks already queued still report.
         If AppIsRun = False Then Exit Sub
-        ' While paused, each word waits one second and is then skipped, not retried.
-        If rulePause = True Then
-          Thread.Sleep(1000)
-          Continue For
-        End If
         If IsCN(LetmDo) Then
           LetmDo = RepTxt(LetmDo)
           strs = Split(LetmDo, "|")

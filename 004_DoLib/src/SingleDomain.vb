@@ -60,11 +60,9 @@ Public Class SingleDomain
             Dim crtime = "未知"
             Dim uptime = "未知"
             Dim extime = "未知"
-            ' An unregistered domain leaves here without raising MyEvent, so a caller gets no line
-            ' for it.
+            ' An unregistered domain gets its line with the three times 未知.
             If isReg = "no" Then
                 reg = "未被注册"
-                Exit Sub
             Else
                 reg = "已被注册"
             End If
@@ -174,7 +172,7 @@ Public Class SingleDomain
             Else
                 zt = "暂不执行"
             End If
-            Dim re = NowDomain & "|" & extime & "|" & extime & "|" & deltime & "|" & nStatus & "|" & zt
+            Dim re = NowDomain & "|" & reg & "|" & crtime & "|" & uptime & "|" & extime & "|" & deltime & "|" & nStatus & "|" & zt
             RaiseEvent MyEvent(re)
         Catch ex As Exception
             Dim re = NowDomain & "|失败|失败|失败|失败|-|-|-|-|-"

@@ -34,6 +34,10 @@ Public Class OleDbConnection
             Rows = Loaded(Source)(2)
         End SyncLock
     End Sub
+
+    ''' <summary>The table stays loaded for the next connection to the same file.</summary>
+    Public Sub Close()
+    End Sub
 End Class
 
 Public Class OleDbParameterCollection
@@ -79,6 +83,9 @@ Public Class OleDbDataReader
         At += 1
         Return At < Found.Count
     End Function
+
+    Public Sub Close()
+    End Sub
 
     Default Public ReadOnly Property Item(ByVal Column As Integer) As Object
         Get

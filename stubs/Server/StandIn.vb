@@ -97,6 +97,12 @@ Module StandIn
         Dim Name As String = LCase(Trim(New StreamReader(Stream, Encoding.UTF8).ReadLine()))
         Dim r As Record = Find(Name)
         Dim Sb As New StringBuilder
+        If r Is Nothing AndAlso Name.EndsWith(".cn") Then
+            ' CNNIC answers a free name with this one short line alone.
+            Dim Free() As Byte = Encoding.UTF8.GetBytes("No matching record." & vbCrLf)
+            Stream.Write(Free, 0, Free.Length)
+            Return
+        End If
         If r Is Nothing Then
             Sb.Append("No match for """ & UCase(Name) & """." & vbCrLf & vbCrLf)
         Else
