@@ -19,6 +19,22 @@ Public Class DoLibTests
         AddHandler One.MyEvent, Sub(re) Line = re
         One.TsoDomain()
         Assert.Equal("ab.com|已被注册|1994年07月30日|2024年07月01日|2029年07月31日", Line)
+        One.TroDomain()
+        Assert.Equal("ab.com|已被注册|1994年07月30日|2024年07月01日|2029年07月31日|2024年07月08日 凌晨：02:00:00|ok|暂不执行", Line)
+        Dim Free As New SingleDomain("cd.com")
+        AddHandler Free.MyEvent, Sub(re) Line = re
+        Free.TsoDomain()
+        Assert.Equal("cd.com|未被注册|未知|未知|未知", Line)
+    End Sub
+
+    <Fact>
+    Public Sub WhoisQueryFindsTheLastTableSuffixAndTimesOutWithoutAServer()
+        Dim Last As New DoInfo("ab.ge")
+        Call New DomainQ(Last).DoMainIsReg()
+        Assert.Equal("未被注册", Last.IsReg)
+        Dim Unknown As New DoInfo("ab.zz")
+        Call New DomainQ(Unknown).DoMainIsReg()
+        Assert.Equal("获取超时", Unknown.IsReg)
     End Sub
 
     <Fact>
@@ -37,15 +53,16 @@ Public Class DoLibTests
 
     <Fact>
     Public Sub CollectedListGetsEmails()
-        Dim Mails As New Dictionary(Of String, String)
+        Dim Mails As New Dictionary(Of String, DoInfo)
         Dim List As New CollDoList("联系 AB.com 或 baidu.cn")
         AddHandler List.ReDoinfo, Sub(d)
-                                      SyncLock Mails : Mails(d.Dname) = d.Email : End SyncLock
+                                      SyncLock Mails : Mails(d.Dname) = d : End SyncLock
                                   End Sub
         List.GetEnList()
         Assert.True(WaitFor(Function() Mails.Count = 2))
-        Assert.Equal("ab@ab.com", Mails("ab.com"))
-        Assert.Equal("dns@baidu.cn", Mails("baidu.cn"))
+        Assert.Equal("ab@ab.com", Mails("ab.com").Email)
+        Assert.Equal("dns@baidu.cn", Mails("baidu.cn").Email)
+        Assert.Equal("cn", Mails("baidu.cn").WhoisSer)
     End Sub
 
     <Fact>
@@ -121,13 +138,17 @@ Public Class DoLibTests
         BesideProgram("CnLib.Dll")
         Dim Added As New List(Of String)
         Dim Edited As New List(Of String)
-        Dim Words As New Latina("weixin 微信 zz", ".com") With {._AppIsRun = True, ._RulePause = False}
+        Dim Words As New Latina("weixin 微信 zz", ".com") With {._AppIsRun = True, ._RulePause = True}
         AddHandler Words.Settle, Sub(act, d)
                                      SyncLock Added
                                          If act = "Add" Then Added.Add(d.Dname & "|" & d.Beian) Else Edited.Add(d.Dname & "|" & d.IsReg)
                                      End SyncLock
                                  End Sub
-        Words.Getlist()
+        ' Started paused: the words wait for the pause to end.
+        Dim Run As New Thread(AddressOf Words.Getlist) With {.IsBackground = True}
+        Run.Start()
+        Thread.Sleep(1500)
+        Words._RulePause = False
         Assert.True(WaitFor(Function() Edited.Count >= 4))
         Thread.Sleep(1000)
         Assert.Equal({"weishen.com|微信", "weixin.com|weixin", "weixin.com|微信", "zz.com|zz"}, Added.OrderBy(Function(x) x).ToArray)

@@ -37,6 +37,10 @@ Public Class JobTests
         Assert.Equal("clientdeleteprohibited", Taken.Status)
         Assert.Equal("未被注册", Got.Edited("baidu.net").IsReg)
         Assert.Equal("立即注册", Got.Edited("baidu.net").Action)
+        ' CNNIC answers a free name in one line shorter than 64 bytes.
+        Dim FreeCn As New D_info("kongbai.cn")
+        Call New D_Quest(FreeCn).DoMainIsReg()
+        Assert.Equal("未被注册", FreeCn.IsReg)
     End Sub
 
     <Fact>
@@ -56,6 +60,13 @@ Public Class JobTests
         Assert.Equal("中国", Got.Edited("zhongguo.com").Beian)
         Assert.Equal(8837461, Got.Edited("zhongguo.com").BdPr)
         Assert.Equal("已被注册", Got.Edited("zhongguo.com").IsReg)
+        ' Clearing nowRun stops a crawl that would go on through every id.
+        Dim Everything As New Baike With {.Ftyp = "顺序", .Max = 1000000, .IsVip = True, .nowRun = True}
+        Dim Crawling As New Thread(AddressOf Everything.run) With {.IsBackground = True}
+        Crawling.Start()
+        Thread.Sleep(500)
+        Everything.nowRun = False
+        Assert.True(Crawling.Join(5000))
     End Sub
 
     <Fact>
@@ -71,13 +82,16 @@ Public Class JobTests
         Assert.Equal("未被注册", Got.Edited("weixiao.com").IsReg)
     End Sub
 
-    ''' <summary>Downloads a namejet list as ReadyDel does and filters it with Text.GetStrL.</summary>
-    Private Function DeletedOn(ByVal Day As Date) As Results
+    ''' <summary>
+    ''' Downloads a namejet list as ReadyDel does, or under the url's own name, and filters it with
+    ''' Text.GetStrL, which lets go of the file when done.
+    ''' </summary>
+    Private Function DeletedOn(ByVal Day As Date, Optional ByVal Named As Boolean = True) As Results
         Dim Folder As String = Path.Combine(Path.GetTempPath(), "namejet" & Now.Ticks)
         Directory.CreateDirectory(Folder)
-        Dim File As String = Format(Day, "yyyy-MM-dd") & ".txt"
+        Dim File As String = If(Named, Format(Day, "yyyy-MM-dd"), Format(Day, "M-dd-yyyy")) & ".txt"
         Dim Done As Boolean = False
-        Dim Down As New DownLoad("http://www.namejet.com/download/" & Format(Day, "M-dd-yyyy") & ".txt", Folder, File)
+        Dim Down As New DownLoad("http://www.namejet.com/download/" & Format(Day, "M-dd-yyyy") & ".txt", Folder, If(Named, File, ""))
         AddHandler Down.DownPro, Sub(f, stag, a, b, c) If stag = "Downed" Then Done = True
         Down.DownStar()
         Assert.True(WaitFor(Function() Done))
@@ -86,6 +100,7 @@ Public Class JobTests
         AddHandler List.ReturnDo, AddressOf Got.Take
         List.GetStrL()
         Assert.True(WaitFor(Function() Got.Edited.Count = Got.Added.Count))
+        Call New FileStream(Folder & "/" & File, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
         Return Got
     End Function
 
@@ -95,11 +110,12 @@ Public Class JobTests
         Assert.Equal({"weiruan.com", "yinyue.com"}, Got.Added.OrderBy(Function(n) n).ToArray)
         Assert.Equal("pendingdelete", Got.Edited("weiruan.com").Status)
         Assert.Equal("可以抢注", Got.Edited("weiruan.com").DoStaStr)
+        Assert.Equal("com", Got.Edited("weiruan.com").WhoisSer)
     End Sub
 
     <Fact>
     Public Sub DeletedNamesOfPastDaysAreFree()
-        Dim Got As Results = DeletedOn(Today.AddDays(-2))
+        Dim Got As Results = DeletedOn(Today.AddDays(-2), False)
         Assert.Equal({"kafei.com"}, Got.Added.ToArray)
         Assert.Equal("未被注册", Got.Edited("kafei.com").IsReg)
     End Sub

@@ -6,6 +6,8 @@ Public Class MainWindowTests
     ''' area shows afterwards.
     ''' </summary>
     Friend Shared Function ClickMenu(ByVal Main As DrasaRo.MainForm, ByVal Title As String) As Control
+        ' At the screen's corner, so that each row is on the screen wherever windows opened before.
+        Main.Location = Point.Empty
         Dim Menu As RenteRix.LeftMenu = Main.Controls.OfType(Of RenteRix.LeftMenu).Single()
         Dim Rows As List(Of CyvoTo.LeftMenuLi) = Part(Menu, "MenuList")
         Dim Row As Integer = Rows.FindIndex(Function(r) r._Title = Title)

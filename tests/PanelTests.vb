@@ -19,12 +19,33 @@ Public Class PanelTests
             Part(Panel, "ComboBar1")._SelectStr = ".com"
             Handle(Panel, "MyButton1_Click")
             Assert.True(WaitFor(Function() Rows(Panel).Count >= 2))
-            Part(Panel, "GR")._Isrun = False
+            Dim First As Object = Part(Panel, "GR")
             Assert.Equal({"aiai.com", "aian.com"}, Rows(Panel).Take(2).Select(Function(d) d.Dname).ToArray)
-            ' A second 开始 takes the same lists, not them twice over.
+            ' A second 开始 stops the first run and takes the same lists, not them twice over.
             Handle(Panel, "MyButton1_Click")
             Part(Panel, "GR")._Isrun = False
+            Assert.False(First._Isrun)
             Assert.Equal(New MyReplace().ReplaceCaseK("两位单拼"), Part(Panel, "Str1"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BaikeSearchStopsTheSearchBeforeIt()
+        Using Main As New DrasaRo.MainForm
+            Main.Show()
+            Dim Panel As DrasaRo.Baidu = MainWindowTests.ClickMenu(Main, "百科词条查询")
+            Panel._IsVip = True
+            For Each Box As String In {"ComboBar1", "ComboBar2", "ComboBar3", "ComboBar4"}
+                Part(Panel, Box)._SelectStr = Part(Panel, Box)._AllData(0)
+            Next
+            Part(Panel, "ComboBar1")._SelectStr = "随机"
+            Handle(Panel, "MyButton1_Click")
+            Assert.True(WaitFor(Function() Part(Panel, "NowFind") IsNot Nothing))
+            Dim First As CyvoTo.Baike = Part(Panel, "NowFind")
+            Handle(Panel, "MyButton1_Click")
+            Assert.True(WaitFor(Function() Part(Panel, "NowFind") IsNot First))
+            Part(Panel, "NowFind").nowRun = False
+            Assert.False(First.nowRun)
         End Using
     End Sub
 

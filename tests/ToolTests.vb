@@ -94,7 +94,12 @@ Public Class ToolTests
         AddHandler Writer.MyEvent, Sub(t, re) Got.Add(t & ":" & re)
         Writer.CreatFile()
         Writer.CreatFile()
-        Assert.Equal({"CreatFile:OK", "AppendFile:OK"}, Got.ToArray)
+        Dim TooLong As New Text(Folder & "\" & New String("x"c, 300) & ".txt", "x")
+        AddHandler TooLong.MyEvent, Sub(t, re) Got.Add(t & ":" & re)
+        TooLong.CreatFile()
+        Assert.Equal({"CreatFile:OK", "AppendFile:OK", "CreatFile:Fail"}, Got.ToArray)
+        Call New Text(Folder & "\valued.txt") With {._FileValue = "f.com"}.ReCreatFile()
+        Assert.Equal("f.com", File.ReadAllText(Folder & "/valued.txt").Trim())
         Call New Text(Name, "c.org").WriteFile()
         Assert.Equal({"A.com,  b.net", "c.org"}, File.ReadAllLines(Folder & "/sub/list.txt"))
         Got.Clear()
@@ -124,6 +129,79 @@ Public Class ToolTests
         AddHandler Filter.ReturnDo, Sub(a, d) If a = "Add" Then Added.Add(d.Dname)
         Filter.GetByL()
         Assert.Equal({"abc.net"}, Added.ToArray)
+        Call New FileStream(Folder & "/sub/list.txt", FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
+        ' A CN list that cannot be written keeps its source and is not reported done.
+        File.WriteAllText(Folder & "/0.txt", "== list ==" & vbLf & " 2001-02-03 " & vbLf & "[a.cn]")
+        Dim Blocked As String = Path.Combine(Program, "待删域名列表", "CN2001-02-03.txt")
+        Directory.CreateDirectory(Blocked)
+        Got.Clear()
+        Dim Cn As New Text(Folder & "\0.txt")
+        AddHandler Cn.MyEvent, Sub(t, re) Got.Add(t & ":" & re)
+        Cn.ReCnFile()
+        Directory.Delete(Blocked)
+        Assert.True(File.Exists(Folder & "/0.txt"))
+        Assert.Empty(Got)
+    End Sub
+
+    <Fact>
+    Public Sub ComboBarPicksOnlyRowsItHolds()
+        Dim Up As MethodInfo = GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Using Host As New Form
+            Dim Box As New RenteRix.ComboBar With {.Width = 200, ._NullStr = "选择"}
+            Host.Controls.Add(Box)
+            Box._AllData = New List(Of String) From {"a", "b", "c", "d", "e"}
+            Host.Show()
+            Box.Height = Box._MaxHeight
+            ' Below the five rows, and then the last row.
+            For Each Y As Integer In {32 + 8 * 28 + 5, 32 + 4 * 28 + 5}
+                Up.Invoke(Box, {New MouseEventArgs(MouseButtons.Left, 1, 10, Y, 0)})
+            Next
+            Assert.Equal({4}, Box._SelectLi.ToArray)
+            Assert.Equal(",e", Box._SelectStr)
+            ' A wheel turn on a list shorter than its track keeps the thumb below the title.
+            GetType(Control).GetMethod("OnMouseWheel", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Box, {New MouseEventArgs(MouseButtons.None, 0, 10, 60, -120)})
+            Assert.Equal(32.0F, CType(Part(Box, "Bar"), RectangleF).Y)
+            ' A shorter list starts with nothing chosen.
+            Box._AllData = New List(Of String) From {"x", "y"}
+            Assert.Empty(Box._SelectLi)
+            Assert.Equal("选择  ", Box._SelectStr)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TextBtnAnswersTheWordsItShows()
+        Dim Got As New List(Of String)
+        Dim Words As New RenteRix.TextBtn With {.Size = New Size(300, 100), ._dStr = "aaa bbb ccc"}
+        AddHandler Words.ReturnStr, Sub(s) Got.Add(s)
+        Dim Rects As List(Of RectangleF) = Part(Words, "RectList")
+        Dim Third As RectangleF = Rects(2)
+        Words._dStr = "x"
+        GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Words, {New MouseEventArgs(MouseButtons.Left, 1, Third.X + 2, Third.Y + 2, 0)})
+        Assert.Empty(Got)
+    End Sub
+
+    <Fact>
+    Public Sub GridKeepsEachEntryInTheTabOfItsStatusAndDeletesTheRowShown()
+        Using Host As New Form With {.Size = New Size(800, 400)}
+            Dim Grid As New RenteRix.GridView With {.Size = New Size(700, 300), .IsVip = True}
+            Host.Controls.Add(Grid)
+            Grid._SetHead = New List(Of DataGridViewTextBoxColumn) From {New DataGridViewTextBoxColumn With {.Name = "Id"}, New DataGridViewTextBoxColumn With {.Name = "DoName"}, New DataGridViewTextBoxColumn With {.Name = "Act"}}
+            Grid._TabLi = New ArrayList From {"全部", "已注册", "未注册", "超时"}
+            Host.Show()
+            For Each Name As String In {"a.com", "b.com", "c.com"}
+                Grid.AddValue(New D_info(Name) With {.Action = "删除数据"})
+                Grid.EditValue(New D_info(Name) With {.IsReg = "未被注册", .Action = "删除数据"})
+            Next
+            Grid.EditValue(New D_info("a.com") With {.IsReg = "已被注册", .Action = "删除数据"})
+            Dim Tabs As List(Of List(Of D_info)) = Part(Grid, "Tabs")
+            Assert.Equal({"a.com"}, Tabs(1).Select(Function(d) d.Dname))
+            Assert.Equal({"b.com", "c.com"}, Tabs(2).Select(Function(d) d.Dname))
+            ' 删除数据 on the first row of 未注册 takes b.com out of that tab.
+            GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Grid, {New MouseEventArgs(MouseButtons.Left, 1, CInt(Part(Grid, "TabWidth")) * 2 + 5, 10, 0)})
+            Grid.GetType().GetMethod("MyTable_CellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Grid, {Nothing, New DataGridViewCellEventArgs(2, 0)})
+            Assert.Equal({"c.com"}, Tabs(2).Select(Function(d) d.Dname))
+            Assert.Equal(3, Tabs(0).Count)
+        End Using
     End Sub
 
     <Fact>
