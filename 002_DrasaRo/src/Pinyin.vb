@@ -232,9 +232,8 @@ Public Class Pinyin
             ' The handler is attached before Start, so the first results raised are not lost.
             AddHandler GR.ReturnDo, AddressOf MyRule_MyEvent
             Dim MyDelegate As New ThreadStart(AddressOf GR.Gabb)
-            Dim MyThread As New Thread(MyDelegate)
-            ' New threads are foreground by default, so this one keeps the process alive until
-            ' Gabb returns.
+            ' A background thread ends with the window.
+            Dim MyThread As New Thread(MyDelegate) With {.IsBackground = True}
             MyThread.Start()
 
         Else
@@ -259,7 +258,7 @@ Public Class Pinyin
             MyRule = New RuleDoth(Po)
             MyRule._AppIsRun = True
             MyDelegate = New ThreadStart(AddressOf MyRule.AllRun)
-            MyThread = New Thread(MyDelegate)
+            MyThread = New Thread(MyDelegate) With {.IsBackground = True}
             AddHandler MyRule.ReturnDo, AddressOf MyRule_MyEvent
 
             MyThread.Start()

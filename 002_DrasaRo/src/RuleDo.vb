@@ -98,7 +98,7 @@ Public Class RuleDo
                 MyRule._AppIsRun = True
                 MyRule._AppIsRun = True
                 MyDelegate = New System.Threading.ThreadStart(AddressOf MyRule.NewRun)
-                MyThread = New System.Threading.Thread(MyDelegate)
+                MyThread = New System.Threading.Thread(MyDelegate) With {.IsBackground = True} '随窗口结束
                 AddHandler MyRule.MyEvent, AddressOf MyRule_MyEvent
                 AddHandler MyRule.ReturnDo, AddressOf MyRule_ReturnDo
                 MyThread.Start()

@@ -119,7 +119,7 @@ Public Class SingelDomain
                 Me.MyRule._AppIsRun = True
                 Me.MyDelegate = New ThreadStart(AddressOf Me.MyRule.AllRun)
 
-                Me.MyThread = New Thread(Me.MyDelegate)
+                Me.MyThread = New Thread(Me.MyDelegate) With {.IsBackground = True} '随窗口结束
                 AddHandler Me.MyRule.MyEvent, AddressOf MyRule_MyEvent
                 AddHandler Me.MyRule.ReturnDo, AddressOf MyRule_ReturnDo
                 Me.MyThread.Start()
