@@ -31,8 +31,8 @@ Public Class ToolTests
         Dim Name As String = "hp" & Now.Ticks & ".com"
         Dim Requests As New List(Of HttpPostGet) From {
             New HttpPostGet("get", "http://api.zgsj.com/agentserver/assist/", "d_name=ab.com"),
-            New HttpPostGet("post", "http://httpapi.com/api/domains/register.xml", "auth-userid=1&api-key=k&domain-name=" & Name),
-            New HttpPostGet("new", "http://httpapi.com/api/domains/register.xml", "auth-userid=1&api-key=k&domain-name=" & Name)}
+            New HttpPostGet("post", "https://httpapi.com/api/domains/register.xml", "auth-userid=1&api-key=k&domain-name=" & Name),
+            New HttpPostGet("new", "https://httpapi.com/api/domains/register.xml", "auth-userid=1&api-key=k&domain-name=" & Name)}
         For Each Req As HttpPostGet In Requests
             AddHandler Req.MyEvents, Sub(lab, re) Got.Add(lab & ":" & re)
         Next

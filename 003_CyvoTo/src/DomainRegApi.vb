@@ -30,7 +30,7 @@ Public Class DomainRegApi
     Private Dpass As Object
     Private nowDo As String
     Private Reid As String
-    Private Host_Url As String = "http://httpapi.com/api/domains/register.xml"
+    Private Host_Url As String = "https://httpapi.com/api/domains/register.xml"
     '注册方法-------------------------------------
     '构造方法{域名,操作,用户ID,密码}
     Public Sub New(ByVal D As String)

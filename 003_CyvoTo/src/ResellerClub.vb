@@ -16,7 +16,7 @@ Public Class ResellerClub
     Private protect_privacy As String = "false"
     Private attr_name1 As String = "idnLanguageCode"
     Private attr_value1 As String = "aze"
-    Private Host_Url As String = "http://httpapi.com/api/domains/register.xml"
+    Private Host_Url As String = "https://httpapi.com/api/domains/register.xml"
 
     Public Sub New(ByVal _auth_userid As String, ByVal _api_key As String, ByVal _domain_name As String, ByVal _customer_id As String, ByVal _reg_contact_id As String, ByVal _admin_contact_id As String, ByVal _tech_contact_id As String, ByVal _billing_contact_id As String)
         auth_userid = _auth_userid

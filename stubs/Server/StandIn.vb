@@ -1,12 +1,15 @@
 ' Stand-in for the internet servers that the program calls, which these machines cannot reach:
-' every WHOIS server (TCP port 43) and the web sites (HTTP port 80) below. /etc/hosts points their
+' every WHOIS server (TCP port 43) and the web sites (HTTP port 80, and HTTPS port 443 with the
+' certificate standin.pfx that setup.sh makes in the state folder) below. /etc/hosts points their
 ' names at 127.0.0.1, and this program answers there from its own data files in data/:
 ' registry.txt (registered domains), baike.txt (encyclopedia entries) and words.txt (a word list).
 ' Registrations made through the APIs are added to the registry while it runs and logged, one line
 ' each, to registrations.txt in the folder given as the first argument (default: the current one).
 Imports System.IO
 Imports System.Net
+Imports System.Net.Security
 Imports System.Net.Sockets
+Imports System.Security.Cryptography.X509Certificates
 Imports System.Text
 Imports System.Threading
 Imports System.Web
@@ -50,11 +53,20 @@ Module StandIn
         Words.AddRange(File.ReadAllLines(Path.Combine(DataDir, "words.txt")).Where(Function(w) w.Trim() <> ""))
         Dim Whois As New TcpListener(IPAddress.Loopback, 43)
         Dim Http As New TcpListener(IPAddress.Loopback, 80)
+        Dim Https As New TcpListener(IPAddress.Loopback, 443)
+        Dim Certificate As New X509Certificate2(Path.Combine(StateDir, "standin.pfx"), "")
         Whois.Start()
         Http.Start()
+        Https.Start()
         Call New Thread(Sub() Serve(Whois, AddressOf AnswerWhois)).Start()
-        Console.WriteLine("stand-in listening on 127.0.0.1:43 and 127.0.0.1:80")
-        Serve(Http, AddressOf AnswerHttp)
+        Call New Thread(Sub() Serve(Https, Sub(Client)
+                                               Dim Tls As New SslStream(Client.GetStream())
+                                               Tls.AuthenticateAsServer(Certificate)
+                                               AnswerHttp(Tls, True)
+                                               Tls.Close()
+                                           End Sub)).Start()
+        Console.WriteLine("stand-in listening on 127.0.0.1:43, 127.0.0.1:80 and 127.0.0.1:443")
+        Serve(Http, Sub(Client) AnswerHttp(Client.GetStream(), False))
     End Sub
 
     Private Sub Serve(ByVal Listener As TcpListener, ByVal Answer As Action(Of TcpClient))
@@ -119,8 +131,8 @@ Module StandIn
         Stream.Write(Bytes, 0, Bytes.Length)
     End Sub
 
-    Private Sub AnswerHttp(ByVal Client As TcpClient)
-        Dim Stream As NetworkStream = Client.GetStream()
+    ''' <summary>One request; Secure tells that it came over HTTPS, which httpapi.com asks for.</summary>
+    Private Sub AnswerHttp(ByVal Stream As Stream, ByVal Secure As Boolean)
         Dim Reader As New StreamReader(Stream, Encoding.ASCII)
         Dim Request() As String = Reader.ReadLine().Split(" "c)
         Dim Host As String = "", Length As Integer = 0
@@ -146,7 +158,7 @@ Module StandIn
             Case "baike.baidu.com/api/lemmapv" : Page = "{""pv"":" & Entries(CInt(Val("&H" & Query("id"))) Mod Entries.Count)(1) & ",""dynamic"":0}"
             Case "dict.baidu.com/s" : Page = WordsPage(Query("wd"), 0)
             Case "www.so.com/s" : Page = WordsPage(Query("q"), CInt(Val(Query("pn"))))
-            Case "httpapi.com/api/domains/register.xml" : Page = ResellerRegister(Form)
+            Case "httpapi.com/api/domains/register.xml" : If Secure Then Page = ResellerRegister(Form)
             Case "chaojizhan.com/api/domain_reg.asp", "domainapi.example/api/domain_reg.asp"
                 Page = If(Register(Query("domain"), Host & "|" & Query("userid") & "|" & Query("password") & "|" & Query("dopwd")), "Success: " & Query("domain") & " 注册成功", "Failed: " & Query("domain") & " 已被注册")
             Case "domainapi.example/api/DomainIsreg.asp" : Page = If(Find(Query("Dname")) Is Nothing, "no", "yes")
