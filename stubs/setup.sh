@@ -15,7 +15,7 @@ mkdir -p run
 # The HTTPS sites' certificate, from a certificate authority of the stand-in's own that Mono's
 # store of this user trusts.
 if [ ! -f run/standin.pfx ]; then
-  openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=stand-in CA" -keyout run/ca.key -out run/ca.crt 2>/dev/null
+  openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=stand-in CA $(date +%s%N)" -keyout run/ca.key -out run/ca.crt 2>/dev/null
   openssl req -newkey rsa:2048 -nodes -subj "/CN=httpapi.com" -keyout run/standin.key -out run/standin.csr 2>/dev/null
   printf 'subjectAltName=DNS:httpapi.com\nextendedKeyUsage=serverAuth\n' > run/standin.ext
   openssl x509 -req -in run/standin.csr -CA run/ca.crt -CAkey run/ca.key -CAcreateserial -days 3650 -extfile run/standin.ext -out run/standin.crt 2>/dev/null
