@@ -179,12 +179,11 @@ Public Class GridView
             ' An entry already in a tab is replaced in place, and leaves a status tab whose text no
             ' longer matches. A missing one is added only to the status tab whose text matches, and
             ' never to tab 0.
-            Dim Status() As String = {"", "已被注册", "未被注册", "获取超时"}
             For i As Integer = 0 To Tabs.Count - 1
                 Dim id As Integer = Tabs.Item(i).FindIndex(Function(ByVal x As CyvoTo.D_info) x.Dname = d.Dname)
                 If id >= 0 Then
                     Tabs.Item(i).Item(id) = d '找到了改变值就行
-                    If i >= 1 And i <= 3 AndAlso d.IsReg <> Status(i) Then Tabs.Item(i).RemoveAt(id)
+                    If (i = 1 And d.IsReg <> "已被注册") Or (i = 2 And d.IsReg <> "未被注册") Or (i = 3 And d.IsReg <> "获取超时") Then Tabs.Item(i).RemoveAt(id)
                 Else
                     ' Tabs 1 to 3 are only reached when _TabLi set that many titles. With fewer,
                     ' no status tab is filled.

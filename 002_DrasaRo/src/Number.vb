@@ -220,9 +220,7 @@ Public Class Number
                             MyRule._AppIsRun = True
                             MyRule._AppIsRun = True
                             MyDelegate = New ThreadStart(AddressOf MyRule.AllRun)
-                            MyThread = New Thread(MyDelegate)
-                            ' A background thread ends with the window.
-                            MyThread.IsBackground = True
+                            MyThread = New Thread(MyDelegate) With {.IsBackground = True} '随窗口结束
                             AddHandler MyRule.ReturnDo, AddressOf MyRule_ReturnDo '添加监听事件
                             MyThread.Start()
                             MyButton1.TextStr = "结束"

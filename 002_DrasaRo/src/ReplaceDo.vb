@@ -192,9 +192,7 @@ Public Class ReplaceDo
                     MyRule._AppIsRun = True
                     FordFn._AppIsRun = True
                     MyDelegate = AddressOf MyRule.AllRun
-                    MyThread = New Thread(MyDelegate)
-                    ' A background thread ends with the window.
-                    MyThread.IsBackground = True
+                    MyThread = New Thread(MyDelegate) With {.IsBackground = True} '随窗口结束
                     AddHandler MyRule.MyEvent, AddressOf MyRule_MyEvent
                     AddHandler MyRule.ReturnDo, AddressOf MyRule_ReturnDo
                     MyThread.Start()
