@@ -114,7 +114,7 @@ Public Class ComboBar
             SelectLi = value
         End Set
     End Property
-    Private Sub ComboBox_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub ComboBar_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         ' Starts collapsed to the title bar, with the thumb at the top of the track.
         Me.Height = MinHeight
         Bar.Y = MinHeight
@@ -141,7 +141,7 @@ Public Class ComboBar
     ''' 绘制列表
     Private Sub DrawList()
         Try
-            Dim FenmetraFont As New Font(Font.FontFamily, Font.Size) '字体
+            Dim NormalFont As New Font(Font.FontFamily, Font.Size) '字体
             Dim BrushBlack As New SolidBrush(Color.Black) '笔刷：黑色
             Dim stringFormat As New StringFormat '文本格式：文字的对齐方式
             stringFormat.LineAlignment = StringAlignment.Center
@@ -156,7 +156,7 @@ Public Class ComboBar
             If AllData.Count > 0 Then '绘制列表内容
                 For i As Int32 = 0 To AllData.Count - 1
                     Dim RectStr As New Rectangle(5, i * LiHeight, Width - 50, LiHeight)
-                    grap.DrawString(AllData(i).ToString, FenmetraFont, BrushBlack, RectStr, stringFormat)
+                    grap.DrawString(AllData(i).ToString, NormalFont, BrushBlack, RectStr, stringFormat)
                     Dim RectDraw0 As New Rectangle(Width - 45 - 20, i * LiHeight + 2, 41, 24)
                     grap.DrawImage(Select_Ico, RectDraw0, RectImg, GraphicsUnit.Pixel)
 
@@ -175,14 +175,14 @@ Public Class ComboBar
             Else
                 SelectStr = NullStr + "  "
             End If
-            Dim Measured As SizeF = grap.MeasureString(SelectStr, FenmetraFont)
+            Dim Measured As SizeF = grap.MeasureString(SelectStr, NormalFont)
             ' Sized to the measured text plus 30 px, because it is drawn at x=5 and later clipped
             ' to Width - MinHeight.
             SelectBg = New Bitmap(Measured.Width + 30, Measured.Height, Imaging.PixelFormat.Format32bppArgb)
             grap.Dispose()
             grap = Graphics.FromImage(SelectBg)
             Dim RectStr0 As New Rectangle(5, 0, SelectBg.Width, SelectBg.Height)
-            grap.DrawString(SelectStr, FenmetraFont, BrushBlack, RectStr0, stringFormat)
+            grap.DrawString(SelectStr, NormalFont, BrushBlack, RectStr0, stringFormat)
 
             Bar.Height = (MaxHeight - MinHeight - BarMin) * (MaxHeight - MinHeight) / (AllData.Count * LiHeight) + BarMin
             grap.Dispose()
@@ -193,7 +193,7 @@ Public Class ComboBar
     ''' 绘制连态图片
     Private Sub DrawNormal()
         Try
-            Dim FenmetraFont As New Font(Font.FontFamily, Font.Size) '字体
+            Dim NormalFont As New Font(Font.FontFamily, Font.Size) '字体
             Dim BrushBlack As New SolidBrush(Color.Black) '笔刷：黑色
             Dim stringFormat As New StringFormat '文本格式：文字的对齐方式
             stringFormat.LineAlignment = StringAlignment.Center
@@ -202,7 +202,7 @@ Public Class ComboBar
 
             Dim Pen As New Pen(Color.FromArgb(200, 200, 200), 1) '边框样式
             A_Grap.DrawRectangle(Pen, New Rectangle(0, 0, Width - 1, Height - 1)) '绘制边框
-            A_Grap.DrawString(NullStr, FenmetraFont, BrushBlack, New Rectangle(5, 0, Width - 1, MinHeight), stringFormat) '标题
+            A_Grap.DrawString(NullStr, NormalFont, BrushBlack, New Rectangle(5, 0, Width - 1, MinHeight), stringFormat) '标题
             A_Grap.DrawLine(Pen, New Point(Width - MinHeight, 3), New Point(Width - MinHeight, MinHeight - 6))  '标题栏分界线
             ' Centres the 10x16 icon in the MinHeight-wide square at the right. With MinHeight 32
             ' that is an offset of 11 and y=8.
@@ -217,7 +217,7 @@ Public Class ComboBar
     End Sub
 
     ''' 鼠标单击事件
-    Private Sub ComboBox_MouseUp(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
+    Private Sub ComboBar_MouseUp(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
         Try
             ' A release after a thumb drag only ends the drag and does not toggle a row.
             If BarPicX = 40 Then
@@ -265,7 +265,7 @@ Public Class ComboBar
     ''' <summary>
     ''' Redraws without the scroll bar, with the list shown from its first row.
     ''' </summary>
-    Private Sub ComboBox_MouseLeave()
+    Private Sub ComboBar_MouseLeave()
         Try
             BarPicX = 20
             Dim Grap As Graphics = Graphics.FromImage(AllBg)
@@ -295,11 +295,11 @@ Public Class ComboBar
 
     End Sub
 
-    Private Sub ComboBox_Resize(sender As System.Object, e As System.EventArgs) Handles Me.Resize
+    Private Sub ComboBar_Resize(sender As System.Object, e As System.EventArgs) Handles Me.Resize
         Setting()
     End Sub
 
-    Private Sub ComboBox_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
+    Private Sub ComboBar_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
         ' Hit test on the thumb. BarMouseY keeps the grab offset so the thumb does not jump under
         ' the cursor.
         If e.X > Width - Bar.Width AndAlso e.Y > Bar.Y And e.Y < Bar.Y + Bar.Height Then
@@ -310,7 +310,7 @@ Public Class ComboBar
     End Sub
 
     ''' 鼠标移动事件
-    Private Sub ComboBox_MouseMove(sender As Object, e As MouseEventArgs) Handles Me.MouseMove
+    Private Sub ComboBar_MouseMove(sender As Object, e As MouseEventArgs) Handles Me.MouseMove
         If BarPicX = 40 Then
             Bar.Y = e.Y - BarMouseY
             ' Keeps the thumb inside the track, between MinHeight and MaxHeight - Bar.Height; a
@@ -321,7 +321,7 @@ Public Class ComboBar
         End If
     End Sub
     ''' 鼠标滚轮事件
-    Private Sub ComboBox_MouseWheel(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseWheel
+    Private Sub ComboBar_MouseWheel(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseWheel
         If e.Delta < 0 Then 'Moved Down
             ' One notch scrolls 20 px of content, scaled to the track. Example: 20*288/560 ≈ 10.3
             ' px of thumb travel.
@@ -333,7 +333,7 @@ Public Class ComboBar
         If Bar.Y < MinHeight Then Bar.Y = MinHeight
         DrawNow()
     End Sub
-    Private Sub ComboBox_MouseHover(sender As Object, e As System.EventArgs) Handles Me.MouseHover
+    Private Sub ComboBar_MouseHover(sender As Object, e As System.EventArgs) Handles Me.MouseHover
         Try
             DrawNow()
         Catch ex As Exception
@@ -381,6 +381,6 @@ Public Class ComboBar
     Private Sub ComboBar_LostFocus(sender As Object, e As EventArgs) Handles Me.LostFocus
         ' Losing focus always collapses the control to the title bar.
         Me.Height = MinHeight
-        ComboBox_MouseLeave()
+        ComboBar_MouseLeave()
     End Sub
 End Class

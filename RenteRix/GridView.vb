@@ -5,7 +5,7 @@ Public Class GridView
 
     Inherits UserControl
     Dim D_info_s As ArrayList = New ArrayList
-    Dim customerInEdit As CyvoTo.D_info
+    Dim infoInEdit As CyvoTo.D_info
     Dim rowInEdit As Integer = -1
 
     Dim rowScopeCommit As Boolean = True
@@ -142,7 +142,7 @@ Public Class GridView
         End With
 
         '双缓存 防止闪烁
-        DoubleBufferedDataGirdView(MyTable, True)
+        DoubleBufferedDataGridView(MyTable, True)
     End Sub
 
     'Tab0由外部添加值
@@ -284,7 +284,7 @@ Public Class GridView
     ''' DoubleBuffered is a protected property of Control, so it can only be set from outside
     ''' through reflection with NonPublic.
     ''' </summary>
-    Public Shared Sub DoubleBufferedDataGirdView(ByVal dgv As DataGridView, ByVal flag As Boolean)
+    Public Shared Sub DoubleBufferedDataGridView(ByVal dgv As DataGridView, ByVal flag As Boolean)
         Dim type As Type = dgv.GetType()
         Dim pi As System.Reflection.PropertyInfo = type.GetProperty("DoubleBuffered", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic)
         pi.SetValue(dgv, flag, Nothing)
@@ -302,7 +302,7 @@ Public Class GridView
             D_info = Nothing
 
             If e.RowIndex = rowInEdit Then
-                D_info = customerInEdit
+                D_info = infoInEdit
             Else
                 D_info = Tabs.Item(NowTabId).Item(e.RowIndex)
             End If
@@ -388,9 +388,6 @@ Public Class GridView
             drawFormat.LineAlignment = StringAlignment.Center
 
 
-            Dim Select_Sou As Bitmap = My.Resources._Select
-
-
             ' The bitmap is rebuilt at the control's current size on every call. That is why
             ' Resize calls DrawTab.
             Dim OldBg As Image = TabBg
@@ -399,9 +396,6 @@ Public Class GridView
 
             '画内部
             If ShowBar = True Then
-
-                Dim rectAngle As Rectangle = New Rectangle(0, 0, 41, 24)
-                Dim rectAngle2 As Rectangle = New Rectangle(0, 0, 41, 24)
 
                 Dim myBrush As SolidBrush = New SolidBrush(Color.FromArgb(130, 193, 255))
                 g.FillRectangle(myBrush, New Rectangle(0, 0, Me.Width, 32))
@@ -417,8 +411,8 @@ Public Class GridView
                 For i As Integer = 0 To TabLi.Count - 1
                     ' The text of each tab starts 10 pixels in from the tab's left edge and is
                     ' centred vertically in the 32-pixel strip.
-                    rectAngle2 = New Rectangle(10 + i * TabWidth, 0, TabWidth, 32)
-                    g.DrawString(TabLi.Item(i).ToString & "(" & Tabs.Item(i).Count & ")", drawFont, drawBrush, rectAngle2, drawFormat)
+                    Dim TextRect As Rectangle = New Rectangle(10 + i * TabWidth, 0, TabWidth, 32)
+                    g.DrawString(TabLi.Item(i).ToString & "(" & Tabs.Item(i).Count & ")", drawFont, drawBrush, TextRect, drawFormat)
                 Next
             End If
 
@@ -431,7 +425,7 @@ Public Class GridView
             BackgroundImage = TabBg
             BackgroundImageLayout = ImageLayout.Tile '让背景图像以左上角开始不断铺满整个控件
             ' What this drawing made, and the picture it replaces, are let go.
-            g.Dispose() : drawFont.Dispose() : drawBrush.Dispose() : Border_Line.Dispose() : Select_Sou.Dispose()
+            g.Dispose() : drawFont.Dispose() : drawBrush.Dispose() : Border_Line.Dispose()
             If OldBg IsNot Nothing Then OldBg.Dispose()
         Catch ex As Exception
 
@@ -473,20 +467,19 @@ Public Class GridView
     End Sub
 
     Private Sub MyTable_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles MyTable.CellClick
-        Dim CellCo As Size = New Size(e.ColumnIndex, e.RowIndex)
         If e.RowIndex >= 0 Then
             ' The action comes from the clicked cell's text, and the domain name is always read
             ' from column 1, so the domain column must stay second in _SetHead.
-            Dim Tmp As String = Convert.ToString(MyTable.Rows.Item(CellCo.Height).Cells(CellCo.Width).Value)
-            Dim Dname As String = Convert.ToString(MyTable.Rows.Item(CellCo.Height).Cells(1).Value)
+            Dim Tmp As String = Convert.ToString(MyTable.Rows.Item(e.RowIndex).Cells(e.ColumnIndex).Value)
+            Dim Dname As String = Convert.ToString(MyTable.Rows.Item(e.RowIndex).Cells(1).Value)
             Select Case Tmp
                 Case "立即注册"
-                    Dim DName_Str As String = MyTable.Rows.Item(CellCo.Height).Cells(1).Value.ToString
+                    Dim DName_Str As String = MyTable.Rows.Item(e.RowIndex).Cells(1).Value.ToString
                     RaiseEvent RegDomian(DName_Str) '将域名传出
                 Case "无法注册"
                     MsgBox("当前域名无法注册", MsgBoxStyle.OkCancel, "警告提示")
                 Case "添加到抢注列表"
-                    Dim rush_Str As String = MyTable.Rows.Item(CellCo.Height).Cells(1).Value.ToString
+                    Dim rush_Str As String = MyTable.Rows.Item(e.RowIndex).Cells(1).Value.ToString
                     Dim Rush As New CyvoTo.Text(Application.StartupPath & "\RushDomainList.csv", rush_Str)
                     Dim MRush As Threading.Thread = New Threading.Thread(AddressOf Rush.WriteFile)
                     MRush.Start()
@@ -509,7 +502,7 @@ Public Class GridView
 
             ' Clearing the selection keeps the clicked action cell from staying highlighted after
             ' the click.
-            MyTable.Rows.Item(CellCo.Height).Cells(CellCo.Width).Selected = False
+            MyTable.Rows.Item(e.RowIndex).Cells(e.ColumnIndex).Selected = False
             MyTable.Refresh()
         End If
     End Sub

@@ -1,5 +1,4 @@
 Imports System.Drawing.Drawing2D
-Imports System.Threading
 
 ''' <summary>
 ''' Draws the menu as one image, one row per MenuList entry, and raises MyEvents with the title of
@@ -9,20 +8,20 @@ Public Class LeftMenu
     Dim MenuStr As String = ""
     Dim MenuList As New List(Of CyvoTo.LeftMenuLi)
     ''' <summary>
-    ''' These are 1x1 placeholders. Load replaces b and m once the menu height is known.
+    ''' These are 1x1 placeholders. Load replaces MenuBmp and HoverBmp once the menu height is known.
     ''' </summary>
     Dim MenuPic As Image = New Bitmap(1, 1, Imaging.PixelFormat.Format32bppArgb)
-    Dim b As Bitmap = New Bitmap(1, 1, Imaging.PixelFormat.Format32bppArgb)
-    Dim m As Bitmap = New Bitmap(1, 1, Imaging.PixelFormat.Format32bppArgb)
+    Dim MenuBmp As Bitmap = New Bitmap(1, 1, Imaging.PixelFormat.Format32bppArgb)
+    Dim HoverBmp As Bitmap = New Bitmap(1, 1, Imaging.PixelFormat.Format32bppArgb)
     Public Event MyEvents(ByVal Id As String)
 
     Dim MyLabelT As String = "欢迎测试程序"
     ''' <summary>
     ''' Row height in pixels. Hit-testing, drawing and the MenuBox height all use it.
     ''' </summary>
-    Dim Nheight As Integer = 42
-    Dim OldMid As Integer = -1
-    Dim OldCid As Integer = -1
+    Dim RowHeight As Integer = 42
+    Dim HoverRow As Integer = -1
+    Dim ChosenRow As Integer = -1
 
     Private Sub LeftMenu_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         LoadMenu()
@@ -30,11 +29,11 @@ Public Class LeftMenu
         MenuBox.Width = Me.Width
         ' The strip height is one row per entry, so LoadMenu must run first. With 29 entries that
         ' is 29 * 42 = 1218 px.
-        MenuBox.Height = MenuList.Count * Nheight
-        ' b holds the base menu and m holds the menu plus the hover band. Both must match the
+        MenuBox.Height = MenuList.Count * RowHeight
+        ' MenuBmp holds the base menu and HoverBmp holds the menu plus the hover band. Both must match the
         ' MenuBox size set above.
-        b = New Bitmap(MenuBox.Width, MenuBox.Height, Imaging.PixelFormat.Format32bppArgb)
-        m = New Bitmap(MenuBox.Width, MenuBox.Height, Imaging.PixelFormat.Format32bppArgb)
+        MenuBmp = New Bitmap(MenuBox.Width, MenuBox.Height, Imaging.PixelFormat.Format32bppArgb)
+        HoverBmp = New Bitmap(MenuBox.Width, MenuBox.Height, Imaging.PixelFormat.Format32bppArgb)
 
         DrawBg()
     End Sub
@@ -49,12 +48,12 @@ Public Class LeftMenu
             Dim MenuBg As Image = My.Resources.FrameLeft
             Dim w As Integer = MenuBox.Width
             Dim h As Integer = MenuBox.Height
-            Dim LefPic As Bitmap = My.Resources._5_120601152046
+            Dim BadgePic As Bitmap = My.Resources.new_badge
             Dim GouPic As Bitmap = My.Resources.checkmark_icon_24
 
             '生成一个画布
-            Dim g As Graphics = Graphics.FromImage(b)
-            ' b is reused on every redraw, so it is cleared to avoid leftovers.
+            Dim g As Graphics = Graphics.FromImage(MenuBmp)
+            ' MenuBmp is reused on every redraw, so it is cleared to avoid leftovers.
             g.Clear(Color.White)
             '绘制背景
             Dim Prect As Rectangle = New Rectangle(0, 0, MenuBg.Width, MenuBg.Height)
@@ -75,11 +74,11 @@ Public Class LeftMenu
                 ' The selected row gets a check mark near the right edge instead of the row
                 ' background. With w = 215 it is drawn at x = 215 - 21 = 194, y = 42 * i + 15,
                 ' size 12x12.
-                If i = OldCid Then
+                If i = ChosenRow Then
                     Dim a As Integer = GouPic.Width
                     Dim c As Integer = GouPic.Height
                     Prect = New Rectangle(0, 0, a, c)
-                    q = New Rectangle((w - Nheight / 2), Nheight * i + 15, Nheight - 30, Nheight - 30)
+                    q = New Rectangle((w - RowHeight / 2), RowHeight * i + 15, RowHeight - 30, RowHeight - 30)
                     g.DrawImage(GouPic, q, Prect, GraphicsUnit.Pixel)
 
                 Else
@@ -88,15 +87,15 @@ Public Class LeftMenu
                     ' The row background is drawn from three 6 px slices of MenuLi: top at (0,0),
                     ' middle at (6,6), bottom at (55,55).
                     Prect = New Rectangle(0, Spos, 6, 6)
-                    q = New Rectangle(0, Nheight * i + 0, w - 4, 6)
+                    q = New Rectangle(0, RowHeight * i + 0, w - 4, 6)
                     g.DrawImage(MenuBg, q, Prect, GraphicsUnit.Pixel)
 
                     Prect = New Rectangle(6, Spos + 6, 6, 6)
-                    q = New Rectangle(0, Nheight * i + 6, w - 4, Nheight - 12)
+                    q = New Rectangle(0, RowHeight * i + 6, w - 4, RowHeight - 12)
                     g.DrawImage(MenuBg, q, Prect, GraphicsUnit.Pixel)
 
                     Prect = New Rectangle(55, Spos + 55, 6, 6)
-                    q = New Rectangle(0, Nheight * (i + 1) - 6, w - 4, 6)
+                    q = New Rectangle(0, RowHeight * (i + 1) - 6, w - 4, 6)
                     g.DrawImage(MenuBg, q, Prect, GraphicsUnit.Pixel)
 
                 End If
@@ -108,28 +107,27 @@ Public Class LeftMenu
                 ' and the offset is (42 - 16) / 2 = 13.
                 Dim MyIcoSize As Integer = Me.Font.SizeInPoints * 1.5
                 Prect = New Rectangle(0, 0, ba, bc)
-                q = New Rectangle((Nheight - MyIcoSize) / 2, Nheight * i + (Nheight - MyIcoSize) / 2, MyIcoSize, MyIcoSize)
+                q = New Rectangle((RowHeight - MyIcoSize) / 2, RowHeight * i + (RowHeight - MyIcoSize) / 2, MyIcoSize, MyIcoSize)
                 g.DrawImage(MenuList(i)._Icon, q, Prect, GraphicsUnit.Pixel)
                 If MenuList(i)._IsNew Then
 
-                    ba = LefPic.Width
-                    bc = LefPic.Height
+                    ba = BadgePic.Width
+                    bc = BadgePic.Height
                     Prect = New Rectangle(0, 0, ba, bc)
                     ' The new-entry badge is drawn at two thirds of its size in the row's top-left
                     ' corner.
-                    q = New Rectangle(0, Nheight * i, ba / 3 * 2, bc / 3 * 2)
-                    g.DrawImage(LefPic, q, Prect, GraphicsUnit.Pixel)
+                    q = New Rectangle(0, RowHeight * i, ba / 3 * 2, bc / 3 * 2)
+                    g.DrawImage(BadgePic, q, Prect, GraphicsUnit.Pixel)
                 End If
 
                 ' An empty title is replaced in the list itself, so MyEvents also reports "按钮".
                 If MenuList(i)._Title = "" Then MenuList(i)._Title = "按钮"
-                Dim myStrSize As Integer = Len(MenuList(i)._Title) * 14
 
                 '标题
-                g.DrawString(MenuList(i)._Title, MyFont, MyBrush, New RectangleF(Nheight, Nheight * i, w - Nheight * 3 / 2, Nheight), sF)
+                g.DrawString(MenuList(i)._Title, MyFont, MyBrush, New RectangleF(RowHeight, RowHeight * i, w - RowHeight * 3 / 2, RowHeight), sF)
             Next
 
-            MenuBox.Image = b
+            MenuBox.Image = MenuBmp
 
 
             g.Dispose()
@@ -140,17 +138,15 @@ Public Class LeftMenu
     End Sub
     Private Sub DrawMove()
         Try
-            Dim G As Graphics = Graphics.FromImage(m)
+            Dim G As Graphics = Graphics.FromImage(HoverBmp)
             G.Clear(Color.White)
-            ' The hover band is painted on a copy in m, so b keeps the unhighlighted menu.
-            Dim ZpsPic As Bitmap = b
-            Dim p As Pen = New Pen(Color.Black, 3)
-            Dim Prect As Rectangle = New Rectangle(0, 0, ZpsPic.Width, ZpsPic.Height)
-            G.DrawImage(ZpsPic, Prect, Prect, GraphicsUnit.Pixel)
+            ' The hover band is painted on a copy in HoverBmp, so MenuBmp keeps the unhighlighted menu.
+            Dim Prect As Rectangle = New Rectangle(0, 0, MenuBmp.Width, MenuBmp.Height)
+            G.DrawImage(MenuBmp, Prect, Prect, GraphicsUnit.Pixel)
 
-            ' The band covers the row at OldMid. When OldMid is -1 it lies above the image, so
+            ' The band covers the row at HoverRow. When HoverRow is -1 it lies above the image, so
             ' nothing is highlighted.
-            Dim r As Rectangle = New Rectangle(0, Nheight * OldMid, ZpsPic.Width - 4, Nheight)
+            Dim r As Rectangle = New Rectangle(0, RowHeight * HoverRow, MenuBmp.Width - 4, RowHeight)
             Dim Bgc As Color = Color.FromArgb(100, 0, 255, 255)
             Dim bh As SolidBrush = New SolidBrush(Bgc)
             G.FillRectangle(bh, r)
@@ -163,40 +159,39 @@ Public Class LeftMenu
     End Sub
 
     Private Sub DrawWindow()
-        MenuBox.Image = m
+        MenuBox.Image = HoverBmp
 
     End Sub
 
     Private Sub LeftMenu_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseMove
-        Dim Mid As Integer
+        Dim Row As Integer
         If MenuBox.Height < Me.Height Then
             MenuBox.Top = 0
-            Mid = Int(e.Y / Nheight)
-            If Mid > MenuList.Count - 1 Then Exit Sub
+            Row = Int(e.Y / RowHeight)
+            If Row > MenuList.Count - 1 Then Exit Sub
         Else
             ' When the strip is taller than the control, it scrolls in proportion to the mouse Y.
             ' With 1218 and 617, e.Y = 617 gives -601, which puts the last row at the bottom.
             MenuBox.Top = (MenuBox.Height - Me.Height) * e.Y / Me.Height * -1
             ' Here the control height is split into one equal band per entry: 617 / 29 ≈ 21.3 px,
             ' so e.Y = 300 maps to row 14.
-            Mid = Int(e.Y / (Me.Height / MenuList.Count))
+            Row = Int(e.Y / (Me.Height / MenuList.Count))
         End If
 
         ' The hover row is only updated when it changes.
-        If Not OldMid = Mid Then
-            OldMid = Mid
-            Dim myThread As New Thread(AddressOf DrawMove)
-            ' Drawn on the UI thread, which also draws b and paints m: two threads may not draw
-            ' on one bitmap.
+        If Not HoverRow = Row Then
+            HoverRow = Row
+            ' Drawn on the UI thread, which also draws MenuBmp and paints HoverBmp: two threads may
+            ' not draw on one bitmap.
             DrawMove()
         End If
 
     End Sub
 
     Private Sub LeftMenu_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseUp
-        ' OldCid stays -1 until the first click, so no event is raised before then.
-        If OldCid < 0 Then Exit Sub
-        RaiseEvent MyEvents(MenuList(OldCid)._Title)
+        ' ChosenRow stays -1 until the first click, so no event is raised before then.
+        If ChosenRow < 0 Then Exit Sub
+        RaiseEvent MyEvents(MenuList(ChosenRow)._Title)
     End Sub
 
     Private Sub LeftMenu_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.VisibleChanged
@@ -207,22 +202,22 @@ Public Class LeftMenu
     End Sub
 
     Private Sub LeftMenu_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.MouseLeave
-        OldMid = -1
+        HoverRow = -1
         DrawMove()
     End Sub
 
     Private Sub LeftMenu_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseDown
-        Dim Mid As Integer
+        Dim Row As Integer
         ' The press is taken where the pointer is in this control: Mono hands a press on the
         ' disabled MenuBox on in MenuBox's own coordinates, which are off by its scroll.
         If MenuBox.Height < Me.Height Then
-            Mid = Int(PointToClient(MousePosition).Y / Nheight)
-            If Mid > MenuList.Count - 1 Then Exit Sub
+            Row = Int(PointToClient(MousePosition).Y / RowHeight)
+            If Row > MenuList.Count - 1 Then Exit Sub
         Else
-            Mid = Int(PointToClient(MousePosition).Y / (Me.Height / MenuList.Count))
+            Row = Int(PointToClient(MousePosition).Y / (Me.Height / MenuList.Count))
         End If
         ' MouseDown sets the selection before MouseUp reports it.
-        OldCid = Mid
+        ChosenRow = Row
         DrawBg()
     End Sub
 
@@ -232,7 +227,7 @@ Public Class LeftMenu
             ' entry with the new badge.
             MenuList.Add(New CyvoTo.LeftMenuLi(My.Resources.mic, "欢迎使用本软件", True))
             MenuList.Add(New CyvoTo.LeftMenuLi(My.Resources.cube, "域名网址导航", True))
-            MenuList.Add(New CyvoTo.LeftMenuLi(My.Resources._59607, "域名展示轮播", True))
+            MenuList.Add(New CyvoTo.LeftMenuLi(My.Resources.slideshow, "域名展示轮播", True))
             MenuList.Add(New CyvoTo.LeftMenuLi(My.Resources.app_window_shell_24, "单个域名查询"))
             MenuList.Add(New CyvoTo.LeftMenuLi(My.Resources.share_icon_24, "规则生成查询"))
             MenuList.Add(New CyvoTo.LeftMenuLi(My.Resources.share_icon_24, "数字组合查询", True))

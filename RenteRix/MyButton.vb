@@ -1,10 +1,10 @@
 Public Class MyButton
 
     ''' <summary>
-    ''' MouseS picks the colour set in DrawBg: 0 normal, 1 pressed, 2 hover or released, 3 disabled.
+    ''' MouseState picks the colour set in DrawBg: 0 normal, 1 pressed, 2 hover or released, 3 disabled.
     ''' Any other value draws as normal.
     ''' </summary>
-    Private MouseS As Integer = 0, Line_Color As Color, Back_Color As Color, Text_Color As Color, Active As Boolean = False, _Text As String = "", ShowIco As Boolean = False, Ico As Image
+    Private MouseState As Integer = 0, Line_Color As Color, Back_Color As Color, Text_Color As Color, Active As Boolean = False, _Text As String = "", ShowIco As Boolean = False, Ico As Image
     Public Property TextStr() As String
         Get
             Return _Text
@@ -53,7 +53,7 @@ Public Class MyButton
             format.Alignment = StringAlignment.Center
             format.LineAlignment = StringAlignment.Center
 
-            Select Case MouseS
+            Select Case MouseState
                 Case 0  '常态
                     Line_Color = Color.FromArgb(145, 157, 162)
                     Back_Color = Color.FromArgb(235, 238, 239)
@@ -105,7 +105,7 @@ Public Class MyButton
     ''' not on entry.
     ''' </summary>
     Private Sub MyButton_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseHover
-        MouseS = 2
+        MouseState = 2
         DrawBg()
     End Sub
 
@@ -114,19 +114,19 @@ Public Class MyButton
     ''' control itself.
     ''' </summary>
     Private Sub MyButton_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
-        MouseS = 1
+        MouseState = 1
         DrawBg()
     End Sub
 
     Private Sub MyButton_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
         ' After release the pointer is still over the button, so it returns to hover colours.
         ' Normal colours come back only on MouseLeave.
-        MouseS = 2
+        MouseState = 2
         DrawBg()
     End Sub
 
     Private Sub MyButton_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseLeave
-        MouseS = 0
+        MouseState = 0
         DrawBg()
     End Sub
 

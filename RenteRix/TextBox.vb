@@ -146,7 +146,7 @@ Public Class TextBox
         End Try
     End Sub
 
-    Private Sub Me_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub TextBox_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Resize
         DrawBg()
     End Sub
 

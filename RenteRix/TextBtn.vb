@@ -8,10 +8,10 @@ Imports System.Drawing.Text
 ''' control's width, and raises ReturnStr with the word under a mouse-up.
 ''' </summary>
 Public Class TextBtn
-    Event ReturnStr(ByVal s As String)
+    Event ReturnStr(ByVal Word As String)
 
     Dim RectList As New List(Of RectangleF)
-    Dim s As Array
+    Dim Words As Array
     Dim Dstr As String = ""
     Dim b As Image = New Bitmap(1, 1)
     Public Property _dStr() As String
@@ -22,7 +22,7 @@ Public Class TextBtn
             Dstr = value
             ' Consecutive spaces give empty entries, and each entry still gets its own rectangle.
             ' The words are laid out again at once, as a Resize does.
-            s = Strings.Split(Dstr, " ")
+            Words = Strings.Split(Dstr, " ")
             TextBtn_Resize(Me, EventArgs.Empty)
         End Set
     End Property
@@ -68,7 +68,7 @@ Public Class TextBtn
         Dim w As Integer = Me.Width
         Dim h As Integer = Me.Height
 
-        ' RectList index i must match s(i), because MouseUp uses the same index to return the
+        ' RectList index i must match Words(i), because MouseUp uses the same index to return the
         ' clicked word.
         RectList.Clear()
         b = New Bitmap(w, h, Imaging.PixelFormat.Format32bppArgb)
@@ -81,14 +81,14 @@ Public Class TextBtn
         Dim fnt As Font = New Font(Me.Font.FontFamily, Me.Font.Size)
         Dim Rect As RectangleF = New RectangleF(0, 0, 1, 1)
 
-        ' Before _dStr is set, s is Nothing and UBound throws. The Resize handler swallows this
+        ' Before _dStr is set, Words is Nothing and UBound throws. The Resize handler swallows this
         ' and the background stays unchanged.
-        For i = 0 To UBound(s)
+        For i = 0 To UBound(Words)
             Dim sf As StringFormat = New StringFormat()
 
-            GB.DrawString(s(i), fnt, Brushes.Black, 0, 0, sf)
+            GB.DrawString(Words(i), fnt, Brushes.Black, 0, 0, sf)
 
-            Dim sz As SizeF = GB.MeasureString(s(i), fnt, 1000, sf)
+            Dim sz As SizeF = GB.MeasureString(Words(i), fnt, 1000, sf)
             If i = 0 Then
                 Rect = New RectangleF(0, 0, sz.Width, sz.Height)
             Else
@@ -101,7 +101,7 @@ Public Class TextBtn
                 End If
             End If
             RectList.Add(Rect)
-            g.DrawString(s(i), fnt, b1, Rect)
+            g.DrawString(Words(i), fnt, b1, Rect)
         Next
 
         Me.BackgroundImage = b
@@ -121,7 +121,7 @@ Public Class TextBtn
             ' Edges count as inside, and the first match wins, so a point on a shared border goes
             ' to the earlier word.
             If inRect(RectList(i), p) Then
-                RaiseEvent ReturnStr(s(i)) '返回单击的字符
+                RaiseEvent ReturnStr(Words(i)) '返回单击的字符
                 Exit For
             End If
         Next

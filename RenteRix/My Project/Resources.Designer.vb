@@ -61,15 +61,15 @@ Namespace My.Resources
             End Get
         End Property
 
-        Friend ReadOnly Property _59607() As System.Drawing.Bitmap
+        Friend ReadOnly Property slideshow() As System.Drawing.Bitmap
             Get
-                Return CType(ResourceManager.GetObject("_59607", resourceCulture), System.Drawing.Bitmap)
+                Return CType(ResourceManager.GetObject("slideshow", resourceCulture), System.Drawing.Bitmap)
             End Get
         End Property
 
-        Friend ReadOnly Property _5_120601152046() As System.Drawing.Bitmap
+        Friend ReadOnly Property new_badge() As System.Drawing.Bitmap
             Get
-                Return CType(ResourceManager.GetObject("_5_120601152046", resourceCulture), System.Drawing.Bitmap)
+                Return CType(ResourceManager.GetObject("new_badge", resourceCulture), System.Drawing.Bitmap)
             End Get
         End Property
 
