@@ -3,11 +3,11 @@
 # (under xvfb-run when there is no display).
 set -e
 cd "$(dirname "$0")"
-[ -f 002_DrasaRo/src/bin/Debug/net48/DrasaRo.exe ] || dotnet build DomainHunter.slnx
+[ -f DrasaRo/bin/Debug/net48/DrasaRo.exe ] || dotnet build DomainHunter.slnx
 # Mono's thread pool starts from two threads a core, grows slowly and also serves the web requests
 # (Windows has I/O threads for them): the rush checks and the stand-in's answers need a hundred.
 export MONO_THREADS_PER_CPU=50
 bash stubs/setup.sh
 export MONO_IOMAP=all
-cd 002_DrasaRo/src/bin/Debug/net48
+cd DrasaRo/bin/Debug/net48
 if [ -n "$DISPLAY" ]; then exec mono DrasaRo.exe; else exec xvfb-run -a -s "-screen 0 1280x800x24" mono DrasaRo.exe; fi
