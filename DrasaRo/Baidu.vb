@@ -4,7 +4,7 @@ Public Class Baidu
 
     Public Event ReturnSoft(ByVal b As Boolean)
     Public Event RegDomian(ByVal d As String)
-    Dim temi As Integer = 0
+    Dim NoticeCount As Integer = 0
     '百度词库专用-----------------------------------------------------
     Dim MaxId As Integer = 10000000
     Dim NowFind As CyvoTo.Baike '正在运行的搜索
@@ -81,12 +81,12 @@ Public Class Baidu
         columnIDValue.Add(New System.Windows.Forms.DataGridViewTextBoxColumn With {.Name = "Act",
                                                                                    .HeaderText = "相关操作"})
         Me.GridView1._SetHead = columnIDValue
-        Dim fakes2 As New ArrayList
-        fakes2.Add("全部数据列表")
-        fakes2.Add("已注册列表")
-        fakes2.Add("未注册列表")
-        fakes2.Add("错误数据列表")
-        Me.GridView1._TabLi = fakes2
+        Dim TabTitles As New ArrayList
+        TabTitles.Add("全部数据列表")
+        TabTitles.Add("已注册列表")
+        TabTitles.Add("未注册列表")
+        TabTitles.Add("错误数据列表")
+        Me.GridView1._TabLi = TabTitles
     End Sub
     Private Sub MyButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyButton1.Click
         ' Each _SelectStr has trailing spaces, so Trim is needed to match its placeholder. Only
@@ -106,7 +106,7 @@ Public Class Baidu
             Else
                 ' Clear old rows and re-arm the one-time notice before a new search.
                 Me.GridView1.ClearData()
-                temi = 0
+                NoticeCount = 0
                 '百度词库后缀---------------------------------------------------
                 Dim GetH As New GetSource("http://baike.baidu.com/")
                 ' These are regex patterns, so "." and "(" are escaped. The text between them is
@@ -115,8 +115,8 @@ Public Class Baidu
                 GetH._StrBottom = "\)"
                 AddHandler GetH.MyEvents, AddressOf GetH_MyEvents
                 ' The page fetch runs off the UI thread; GetH_MyEvents then starts the search.
-                Dim Tests2 As New Threading.Thread(AddressOf GetH.GetLabel)
-                Tests2.Start()
+                Dim LabelThread As New Threading.Thread(AddressOf GetH.GetLabel)
+                LabelThread.Start()
             End If
         End If
     End Sub
@@ -157,16 +157,16 @@ Public Class Baidu
             If NowFind IsNot Nothing Then NowFind.nowRun = False
             NowFind = newFind
 
-            Dim Tests As New Threading.Thread(AddressOf newFind.run)
-            Tests.Start()
+            Dim FindThread As New Threading.Thread(AddressOf newFind.run)
+            FindThread.Start()
         Catch ex As Exception
 
         End Try
     End Sub
     Private Sub newFind_Return_Exit(ByVal act As String)
-        ' Shows the limit notice once per search. MyButton1_Click resets temi to 0.
-        If temi <= 0 Then
-            temi += 1
+        ' Shows the limit notice once per search. MyButton1_Click resets NoticeCount to 0.
+        If NoticeCount <= 0 Then
+            NoticeCount += 1
             MsgBox("非VIP用户每次最多只能查询50条数据，感谢您的支持" & vbCrLf & "是否立即升级成VIP用户", MsgBoxStyle.OkCancel)
         End If
     End Sub

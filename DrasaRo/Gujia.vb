@@ -104,9 +104,9 @@ Public Class Gujia
                 ' Lines without a dot, including blank ones, are skipped. Empty text splits to one
                 ' empty element, so nothing is queued.
                 If InStr(url, ".") > 0 Then
-                Dim do0 As New CyvoTo.D_Quest(url) : AddHandler do0.ReDoinfo, AddressOf ReDoinfo
+                Dim Quest As New CyvoTo.D_Quest(url) : AddHandler Quest.ReDoinfo, AddressOf ReDoinfo
                 ' One work item is queued per domain, so lookups run in parallel.
-                Threading.ThreadPool.QueueUserWorkItem(AddressOf do0.GetPrice)
+                Threading.ThreadPool.QueueUserWorkItem(AddressOf Quest.GetPrice)
             End If
 
         Next

@@ -183,28 +183,28 @@ Public Class Number
                 Else
                     ' Turns the tags "(非3)(非7)" into "3,7,". The trailing comma gives an empty
                     ' last item, which is skipped below.
-                    Dim hefeiArr As String = rMid.Replace("(", "").Replace("非", "").Replace(")", ",") '非
-                    Dim Zarr As String = ""
+                    Dim ExcludeStr As String = rMid.Replace("(", "").Replace("非", "").Replace(")", ",") '非
+                    Dim RuleStr As String = ""
                     Dim numArr As Array
                     ' One bracket group per digit position. Narr runs once per position, so in
                     ' random mode each position gets its own order.
                     For i As Integer = 1 To MyLen
-                        Zarr = Zarr + Narr() '排序
+                        RuleStr = RuleStr + Narr() '排序
                     Next
-                    numArr = Split(hefeiArr, ",") '非
+                    numArr = Split(ExcludeStr, ",") '非
                     For j As Integer = 0 To UBound(numArr)
                         If numArr(j) <> "" Then
-                            Zarr = Zarr.Replace(numArr(j), "")
+                            RuleStr = RuleStr.Replace(numArr(j), "")
                         End If
                     Next
                     ' Digits are excluded before the prefix and suffix are added, so they stay in
                     ' those. Their angle brackets become square brackets in the pattern.
-                    Zarr = rLeft.Replace("<", "[").Replace(">", "]") + Zarr & rRight.Replace("<", "[").Replace(">", "]") '合成域名
+                    RuleStr = rLeft.Replace("<", "[").Replace(">", "]") + RuleStr & rRight.Replace("<", "[").Replace(">", "]") '合成域名
                     ' Removing a digit from "[0,1,2]" leaves "[0,,2]". Collapsing the doubled
                     ' commas gives "[0,2]". This runs after the prefix and suffix are joined, so
                     ' it reaches them too.
-                    Do While InStr(Zarr, ",,") <> 0
-                        Zarr = Zarr.Replace(",,", ",")
+                    Do While InStr(RuleStr, ",,") <> 0
+                        RuleStr = RuleStr.Replace(",,", ",")
                     Loop
                     If MyButton1.TextStr = "开始" Then '开始
                         ' Members who aren't signed in only raise ReturnSoft(False). Nothing is
@@ -215,9 +215,8 @@ Public Class Number
                             GridView1.ClearData() '清除数据
                             ' ComboBar1 allows several endings. Its selection text goes into one
                             ' bracket group.
-                            Dim RegStr As String = Zarr + "[" + ComboBar1._SelectStr + "]"
+                            Dim RegStr As String = RuleStr + "[" + ComboBar1._SelectStr + "]"
                             MyRule = New CyvoTo.RuleDoth(RegStr)
-                            MyRule._AppIsRun = True
                             MyRule._AppIsRun = True
                             MyDelegate = New ThreadStart(AddressOf MyRule.AllRun)
                             MyThread = New Thread(MyDelegate) With {.IsBackground = True} '随窗口结束

@@ -223,8 +223,8 @@ Public Class Pinyin
         If StrTyp = PyTyp._KeyCode Or StrTyp = PyTyp._FullFixed Then
             ' The pattern box is single-choice, so removing commas leaves just the one chosen
             ' pattern.
-            Dim Str33 As String = Trim(Me.ComboBox3._SelectStr.Replace(",", ""))
-            GR = New ByGroup(Str1, Str2, Str33, DomName)
+            Dim Pattern As String = Trim(Me.ComboBox3._SelectStr.Replace(",", ""))
+            GR = New ByGroup(Str1, Str2, Pattern, DomName)
             ' The run flags are set before the thread starts, so Gabb sees the running, unpaused
             ' state from its first step.
             GR._Isrun = True
@@ -254,8 +254,8 @@ Public Class Pinyin
             Next
             ' Built as four bracketed groups in the fixed order first length, second length, third
             ' length, suffixes. For example: "[a][b][c][.com]".
-            Dim Po As String = "[" & Str1 & "]" & "[" & Str2 & "]" & "[" & Str3 & "]" & "[" & DomName & "]"
-            MyRule = New RuleDoth(Po)
+            Dim Rule As String = "[" & Str1 & "]" & "[" & Str2 & "]" & "[" & Str3 & "]" & "[" & DomName & "]"
+            MyRule = New RuleDoth(Rule)
             MyRule._AppIsRun = True
             MyDelegate = New ThreadStart(AddressOf MyRule.AllRun)
             MyThread = New Thread(MyDelegate) With {.IsBackground = True}

@@ -246,9 +246,9 @@ Public Class ReadyDel
                     ' CN lists come from the three URLs in DelUrl, which Load fills. GetCnSer
                     ' reports through Ctime_Myevents using the same stag values as the other
                     ' downloader.
-                    Dim CneTime As New GetCnSer(DelUrl, dts)
-                    AddHandler CneTime.Myevents, AddressOf Ctime_Myevents
-                    Dim Thread3 As New Thread(AddressOf CneTime.runByAct)
+                    Dim CnList As New GetCnSer(DelUrl, dts)
+                    AddHandler CnList.Myevents, AddressOf Ctime_Myevents
+                    Dim Thread3 As New Thread(AddressOf CnList.runByAct)
                     Thread3.Start()
                 End If
 

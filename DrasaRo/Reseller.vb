@@ -112,8 +112,8 @@ Public Class Reseller
         PrintWindow1.AddNewLi(s)
     End Sub
     Private Sub Rd_MyEvent(ByVal R As String)
-        Dim asc As New DelegateHandler_List(AddressOf FillLabel)
-        Me.Invoke(asc, R)
+        Dim labelHandler As New DelegateHandler_List(AddressOf FillLabel)
+        Me.Invoke(labelHandler, R)
     End Sub
     Private Sub FillLabel(ByVal str As String)
         Label1.Text = str

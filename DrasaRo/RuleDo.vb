@@ -96,7 +96,6 @@ Public Class RuleDo
                 Dim TS As String = TextBox1._Text & "[" & ComboBox1._SelectStr & "]"
                 MyRule = New RuleDoth(TS)
                 MyRule._AppIsRun = True
-                MyRule._AppIsRun = True
                 MyDelegate = New System.Threading.ThreadStart(AddressOf MyRule.NewRun)
                 MyThread = New System.Threading.Thread(MyDelegate) With {.IsBackground = True} '随窗口结束
                 AddHandler MyRule.MyEvent, AddressOf MyRule_MyEvent

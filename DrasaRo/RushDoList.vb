@@ -63,8 +63,8 @@ Public Class RushDoList
         AddHandler T.ReturnDo, AddressOf GetTxt_returnDo
         ' The file is read on a worker thread, so the reader's events arrive off the UI thread and
         ' any grid update must go through Invoke.
-        Dim ffff As New System.Threading.Thread(AddressOf T.GetStrAll)
-        ffff.Start()
+        Dim ReadThread As New System.Threading.Thread(AddressOf T.GetStrAll)
+        ReadThread.Start()
     End Sub
     'Add Edit 双方法
     Private Sub GetTxt_returnDo(ByVal Action As String, ByVal D As CyvoTo.D_info)
@@ -78,8 +78,8 @@ Public Class RushDoList
                     ' the order the reader reports them.
                     Me.Invoke(_Add, D)
                 Case "Edit"
-                    Dim my As New DelegateHandler(AddressOf FillList)
-                    Me.Invoke(my, D)
+                    Dim _Fill As New DelegateHandler(AddressOf FillList)
+                    Me.Invoke(_Fill, D)
             End Select
         Catch ex As Exception
         End Try
@@ -132,8 +132,8 @@ Public Class RushDoList
                 Dim T As New CyvoTo.Text(Str, "")
                 AddHandler T.MyEvent, AddressOf GetTxt_MyEvent
                 AddHandler T.ReturnDo, AddressOf GetTxt_returnDo
-                Dim ffff As New System.Threading.Thread(AddressOf T.GetStrAll)
-                ffff.Start()
+                Dim ReadThread As New System.Threading.Thread(AddressOf T.GetStrAll)
+                ReadThread.Start()
             End If
         Catch ex As Exception
         End Try
@@ -146,8 +146,8 @@ Public Class RushDoList
             ' list once it finishes reading.
             GridView1.SaveAll("RushDomainList.csv")
         End If
-        Dim my As New LoadHandler(AddressOf LoadFile)
-        Me.Invoke(my, New Object() {re})
+        Dim _Load As New LoadHandler(AddressOf LoadFile)
+        Me.Invoke(_Load, New Object() {re})
     End Sub
     Private Sub LoadFile(ByVal re As String)
     End Sub

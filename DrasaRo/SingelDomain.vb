@@ -116,7 +116,6 @@ Public Class SingelDomain
 
                 Me.MyRule = New RuleDoth(rule)
                 Me.MyRule._AppIsRun = True
-                Me.MyRule._AppIsRun = True
                 Me.MyDelegate = New ThreadStart(AddressOf Me.MyRule.AllRun)
 
                 Me.MyThread = New Thread(Me.MyDelegate) With {.IsBackground = True} '随窗口结束
