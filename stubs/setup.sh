@@ -5,7 +5,7 @@
 # already answers. Run from the repository root after the build.
 set -e
 root=$(pwd)
-hosts=$(grep -o '"whois\.centralnic\.net|[^"]*"' 003_CyvoTo/src/WhoisTable.vb | tr -d '"' | tr '|' '\n' | sed 's/^[^,]*,//' | sort -u)
+hosts=$(grep -o '"whois\.centralnic\.net|[^"]*"' CyvoTo/WhoisTable.vb | tr -d '"' | tr '|' '\n' | sed 's/^[^,]*,//' | sort -u)
 hosts="$hosts www.baidu.com baike.baidu.com dict.baidu.com www.so.com www.namejet.com www.cnnic.cn httpapi.com chaojizhan.com api.zgsj.com www.portal.example domainapi.example"
 for h in $hosts; do
   grep -qE "^127\.0\.0\.1[[:space:]]+$h\$" /etc/hosts || echo "127.0.0.1 $h" >> /etc/hosts
