@@ -141,7 +141,7 @@ Public Class ComboBar
     ''' 绘制列表
     Private Sub DrawList()
         Try
-            Dim NormalFont As New Font(Font.FontFamily, Font.Size) '字体
+            Dim FenmetraFont As New Font(Font.FontFamily, Font.Size) '字体
             Dim BrushBlack As New SolidBrush(Color.Black) '笔刷：黑色
             Dim stringFormat As New StringFormat '文本格式：文字的对齐方式
             stringFormat.LineAlignment = StringAlignment.Center
@@ -156,7 +156,7 @@ Public Class ComboBar
             If AllData.Count > 0 Then '绘制列表内容
                 For i As Int32 = 0 To AllData.Count - 1
                     Dim RectStr As New Rectangle(5, i * LiHeight, Width - 50, LiHeight)
-                    grap.DrawString(AllData(i).ToString, NormalFont, BrushBlack, RectStr, stringFormat)
+                    grap.DrawString(AllData(i).ToString, FenmetraFont, BrushBlack, RectStr, stringFormat)
                     Dim RectDraw0 As New Rectangle(Width - 45 - 20, i * LiHeight + 2, 41, 24)
                     grap.DrawImage(Select_Ico, RectDraw0, RectImg, GraphicsUnit.Pixel)
 
@@ -175,14 +175,14 @@ Public Class ComboBar
             Else
                 SelectStr = NullStr + "  "
             End If
-            Dim Measured As SizeF = grap.MeasureString(SelectStr, NormalFont)
+            Dim Measured As SizeF = grap.MeasureString(SelectStr, FenmetraFont)
             ' Sized to the measured text plus 30 px, because it is drawn at x=5 and later clipped
             ' to Width - MinHeight.
             SelectBg = New Bitmap(Measured.Width + 30, Measured.Height, Imaging.PixelFormat.Format32bppArgb)
             grap.Dispose()
             grap = Graphics.FromImage(SelectBg)
             Dim RectStr0 As New Rectangle(5, 0, SelectBg.Width, SelectBg.Height)
-            grap.DrawString(SelectStr, NormalFont, BrushBlack, RectStr0, stringFormat)
+            grap.DrawString(SelectStr, FenmetraFont, BrushBlack, RectStr0, stringFormat)
 
             Bar.Height = (MaxHeight - MinHeight - BarMin) * (MaxHeight - MinHeight) / (AllData.Count * LiHeight) + BarMin
             grap.Dispose()
@@ -193,7 +193,7 @@ Public Class ComboBar
     ''' 绘制连态图片
     Private Sub DrawNormal()
         Try
-            Dim NormalFont As New Font(Font.FontFamily, Font.Size) '字体
+            Dim FenmetraFont As New Font(Font.FontFamily, Font.Size) '字体
             Dim BrushBlack As New SolidBrush(Color.Black) '笔刷：黑色
             Dim stringFormat As New StringFormat '文本格式：文字的对齐方式
             stringFormat.LineAlignment = StringAlignment.Center
@@ -202,7 +202,7 @@ Public Class ComboBar
 
             Dim Pen As New Pen(Color.FromArgb(200, 200, 200), 1) '边框样式
             A_Grap.DrawRectangle(Pen, New Rectangle(0, 0, Width - 1, Height - 1)) '绘制边框
-            A_Grap.DrawString(NullStr, NormalFont, BrushBlack, New Rectangle(5, 0, Width - 1, MinHeight), stringFormat) '标题
+            A_Grap.DrawString(NullStr, FenmetraFont, BrushBlack, New Rectangle(5, 0, Width - 1, MinHeight), stringFormat) '标题
             A_Grap.DrawLine(Pen, New Point(Width - MinHeight, 3), New Point(Width - MinHeight, MinHeight - 6))  '标题栏分界线
             ' Centres the 10x16 icon in the MinHeight-wide square at the right. With MinHeight 32
             ' that is an offset of 11 and y=8.
