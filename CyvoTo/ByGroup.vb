@@ -13,7 +13,7 @@ Public Class ByGroup
     Dim ComArr As Array = Split(Com, ",")
     Private rulePause As Boolean = False
     ''' <summary>
-    ''' Gabb exits before its first name if this is False, so set _Isrun to True before calling it.
+    ''' Combine exits before its first name if this is False, so set _Isrun to True before calling it.
     ''' A stopped run raises no EndClass.
     ''' </summary>
     Dim AppIsRun As Boolean = False
@@ -68,7 +68,7 @@ Public Class ByGroup
     ''' With the defaults (four letters, four digits, "AB", ".com") this makes 16 names, "a1.com" to
     ''' "d4.com". At least 100 ms passes between names, so 16 names take 1.6 s or more.
     ''' </summary>
-    Public Sub Gabb()
+    Public Sub Combine()
         Dim RegOut As String = ""
         Dim Outf As String = ""
         Dim DoRun As String = ""

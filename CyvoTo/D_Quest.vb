@@ -68,7 +68,7 @@ Public Class D_Quest
                 ' A VB array bound is its upper index, so this holds ReceiveBufferSize + 1 bytes;
                 ' each read fills at most ReceiveBufferSize.
                 Dim bytes As Byte() = New Byte(tcpClient.ReceiveBufferSize) {}
-                Dim numBytesRead As Integer = netStream.Read(bytes, 0, CInt(tcpClient.ReceiveBufferSize))
+                Dim numBytesRead As Integer = netStream.Read(bytes, 0, tcpClient.ReceiveBufferSize)
 
                 While True
                     ' The 0 returned once the server closes ends the loop.
@@ -77,7 +77,7 @@ Public Class D_Quest
                         Exit While
                     End If
                     retStr = retStr + System.Text.Encoding.UTF8.GetString(bytes, 0, numBytesRead)
-                    numBytesRead = netStream.Read(bytes, 0, CInt(tcpClient.ReceiveBufferSize))
+                    numBytesRead = netStream.Read(bytes, 0, tcpClient.ReceiveBufferSize)
                 End While
                 netStream.Close()
 
@@ -119,7 +119,7 @@ Public Class D_Quest
                 Dim querry As Byte() = System.Text.Encoding.UTF8.GetBytes(DoName.Dname + Chr(13) + Chr(10))
                 netStream.Write(querry, 0, querry.Length)
                 Dim bytes As Byte() = New Byte(tcpClient.ReceiveBufferSize) {}
-                Dim numBytesRead As Integer = netStream.Read(bytes, 0, CInt(tcpClient.ReceiveBufferSize))
+                Dim numBytesRead As Integer = netStream.Read(bytes, 0, tcpClient.ReceiveBufferSize)
 
                 While True
                     If numBytesRead < 1 Then
@@ -127,7 +127,7 @@ Public Class D_Quest
                         Exit While
                     End If
                     retStr = retStr + System.Text.Encoding.UTF8.GetString(bytes, 0, numBytesRead)
-                    numBytesRead = netStream.Read(bytes, 0, CInt(tcpClient.ReceiveBufferSize))
+                    numBytesRead = netStream.Read(bytes, 0, tcpClient.ReceiveBufferSize)
 
 
                 End While
@@ -289,7 +289,7 @@ Public Class D_Quest
         Try
             Dim uptimestr As String = "(status:)\s*\w+"
 
-            Dim mann As String = ""
+            Dim StatusStr As String = ""
             Dim regex As New System.Text.RegularExpressions.Regex(uptimestr)
             Dim regex2 As New System.Text.RegularExpressions.Regex(uptimestr)
 
@@ -297,17 +297,17 @@ Public Class D_Quest
             Dim mc As System.Text.RegularExpressions.MatchCollection = regex2.Matches(Dinfo)
             For i = 0 To mc.Count - 1
                 ' Always keeps the first match, even when the loop runs more than once.
-                mann = mc(0).Value
+                StatusStr = mc(0).Value
             Next
 
             regex = Nothing
 
-            mann = LCase(mann)
-            mann = Replace(mann, "status:", "")
-            mann = Trim(mann)
+            StatusStr = LCase(StatusStr)
+            StatusStr = Replace(StatusStr, "status:", "")
+            StatusStr = Trim(StatusStr)
 
 
-            DoName.Status = mann
+            DoName.Status = StatusStr
             regex2 = Nothing
         Catch ex As Exception
 
@@ -494,9 +494,9 @@ out:    RaiseEvent ReDoinfo(DoName)
     Public Sub GetPrice()
         Try
             ' Splits at the first dot: "abc.com.cn" gives "abc" and tag "com.cn".
-            Dim domian As String = Left(DoName.Dname, InStr(DoName.Dname, ".") - 1)
+            Dim NamePart As String = Left(DoName.Dname, InStr(DoName.Dname, ".") - 1)
             Dim tag As String = Right(DoName.Dname, Len(DoName.Dname) - InStr(DoName.Dname, "."))
-            Dim url As String = "http://www.baidu.com/s?wd=" & domian
+            Dim url As String = "http://www.baidu.com/s?wd=" & NamePart
             Dim webhtml As New GetHtml
             Dim html As String = webhtml.GetHTML(url, "UTF-8")
             Dim get_html As New GetSource(url)

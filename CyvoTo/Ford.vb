@@ -30,7 +30,7 @@ Public Class Ford
     Public Function blnFileExist(ByVal path As String) As Boolean
         Return File.Exists(path) OrElse Directory.Exists(path)
     End Function
-    Public Sub BulidFord(ByVal path As String)
+    Public Sub BuildFord(ByVal path As String)
         Directory.CreateDirectory(path)
     End Sub
     ''' <summary>

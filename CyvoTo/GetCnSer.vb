@@ -61,9 +61,9 @@ Public Class GetCnSer
                 Debug.Print([file])
                 Dim txt As New Text(Application.StartupPath + "\待删域名列表\" & [file])
                 AddHandler txt.MyEvent, New Text.MyEventEventHandler(AddressOf GetTxt_MyEvent)
-                Dim txtThrend As System.Threading.Thread
-                txtThrend = New System.Threading.Thread(AddressOf txt.ReCnFile)
-                txtThrend.Start()
+                Dim txtThread As System.Threading.Thread
+                txtThread = New System.Threading.Thread(AddressOf txt.ReCnFile)
+                txtThread.Start()
             Case "Downing"
                 RaiseEvent Myevents([file], stag, Fsize, Receive, PValue)
         End Select

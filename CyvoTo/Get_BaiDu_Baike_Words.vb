@@ -11,8 +11,8 @@ Public Class Get_BaiDu_Baike_Words
     End Sub
     Sub run()
         Try
-            Dim get_tiltle As New GetSource("", Hdata)
-            Dim Titlename = get_tiltle.GetTinHtml(Hdata, "<title>", "_百度百科</title>")
+            Dim get_title As New GetSource("", Hdata)
+            Dim Titlename = get_title.GetTinHtml(Hdata, "<title>", "_百度百科</title>")
             ' With no title, MyReturn is never raised, so the page produces no result at all.
             If Titlename = "" Then
                 Exit Sub
@@ -21,7 +21,7 @@ Public Class Get_BaiDu_Baike_Words
             End If
             ' The id token after newLemmaIdEnc:" is what the view-count API expects in place of
             ' the view number.
-            ReadPage = get_tiltle.GetTinHtml(Hdata, "newLemmaIdEnc:""", """")
+            ReadPage = get_title.GetTinHtml(Hdata, "newLemmaIdEnc:""", """")
             ThreadPool.QueueUserWorkItem(Sub() GetRead())
         Catch ex As Exception
 

@@ -58,7 +58,7 @@ Public Class MyReplace
     ''' <summary>
     ''' True when every segment has options and each option holds only letters, digits, "-" and ".".
     ''' </summary>
-    Public Function vilidate(ByVal str As String) As Boolean
+    Public Function validate(ByVal str As String) As Boolean
         If str = "" Then Return False
         For Each Seg As String In Split(str, "|")
             If Not Regex.IsMatch(Seg, "^[a-z0-9\-\.]+(,[a-z0-9\-\.]+)*$") Then Return False

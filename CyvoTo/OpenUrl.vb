@@ -6,7 +6,7 @@ Public Class OpenUrl
     Sub New(ByVal _url As String)
         Url = _url
     End Sub
-    Sub ay()
+    Sub Open()
         Try
             System.Diagnostics.Process.Start(Url)
         Catch ex As Exception

@@ -28,8 +28,8 @@ Public Class OpenWeb
         Dim mUrl As String = MarkUrl + "?m=" + Mid + "&u=" + user + "&p=" + Pass
         Dim getSession As New GetSource(mUrl)
         AddHandler getSession.MyEvents, AddressOf getSession_MyEvents
-        Dim qqThread As New Thread(AddressOf getSession.GetAll)
-        qqThread.Start()
+        Dim SessionThread As New Thread(AddressOf getSession.GetAll)
+        SessionThread.Start()
 
     End Sub
     Private Sub getSession_MyEvents(ByVal re As String)

@@ -32,8 +32,8 @@ Public Class ResellerClub
         Try
             Dim req As New HttpPostGet("string", Host_Url, setData)
             AddHandler req.MyEvents, AddressOf PostPara_MyEvents
-            Dim qqThread As New Threading.Thread(AddressOf req.PostHttp)
-            qqThread.Start()
+            Dim PostThread As New Threading.Thread(AddressOf req.PostHttp)
+            PostThread.Start()
         Catch ex As Exception
             ex = Nothing
         End Try
@@ -41,9 +41,9 @@ Public Class ResellerClub
     Private Sub PostPara_MyEvents(ByVal Lab As String, ByVal re As String)
         Dim xml As String = re
         Dim xmlObj As New CSysXML(xml, Lab)
-        Dim qqThread As New Threading.Thread(AddressOf xmlObj.GetXmlByLine)
+        Dim XmlThread As New Threading.Thread(AddressOf xmlObj.GetXmlByLine)
         AddHandler xmlObj.MyEvents, AddressOf NewXml_MyEvents
-        qqThread.Start()
+        XmlThread.Start()
     End Sub
     Private Sub NewXml_MyEvents(ByVal re As String)
         RaiseEvent myEvent(re)

@@ -21,7 +21,7 @@ Public Class RuleDoth
     End Sub
 
     Public Sub New(ByVal str As String)
-        ' Cleaned once here. Each run then transforms it with ChgStr and stops if vilidate rejects
+        ' Cleaned once here. Each run then transforms it with ChgStr and stops if validate rejects
         ' the result.
         InputStr = myDoCmd.ReplaceK(str)
     End Sub
@@ -67,7 +67,7 @@ Public Class RuleDoth
             Dim UBD As Integer = 0
             TestStr = myDoCmd.ChgStr(InputStr)
             ' Returns without raising #RunOver# and without clearing _AppIsRun.
-            If (myDoCmd.vilidate(TestStr) = False) Then
+            If (myDoCmd.validate(TestStr) = False) Then
                 Exit Sub
             Else
                 Dim TestList = Split(TestStr, "|")
@@ -170,7 +170,7 @@ Public Class RuleDoth
             Dim UBD As Integer = 0
             TestStr = myDoCmd.ChgStr(InputStr)
             Debug.Print(TestStr)
-            If (myDoCmd.vilidate(TestStr) = False) Then
+            If (myDoCmd.validate(TestStr) = False) Then
                 Exit Sub
             Else
                 Dim TestList = Split(TestStr, "|")
@@ -250,7 +250,7 @@ Public Class RuleDoth
             Dim DoindNO(70) As Integer
             Dim UBD As Integer = 0
             TestStr = myDoCmd.ChgStr(InputStr)
-            If (myDoCmd.vilidate(TestStr) = False) Then
+            If (myDoCmd.validate(TestStr) = False) Then
                 Exit Sub
             Else
                 Dim TestList = Split(TestStr, "|")

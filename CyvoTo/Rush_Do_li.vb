@@ -153,10 +153,10 @@ Public Class Rush_Do_li
     '获取是否是实零转换期
     Private Function ShiLing() As Boolean
         Dim shiLingN As Boolean = False
-        Dim ksR As Date = Year(Now) & "-" & "03-27" '0时
-        Dim JsR As Date = Year(Now) & "-" & "10-30" '5时
-        Dim D0 As Long = DateDiff(DateInterval.Day, ksR, Now())
-        Dim D1 As Long = DateDiff(DateInterval.Day, JsR, Now())
+        Dim StartDay As Date = Year(Now) & "-" & "03-27" '0时
+        Dim EndDay As Date = Year(Now) & "-" & "10-30" '5时
+        Dim D0 As Long = DateDiff(DateInterval.Day, StartDay, Now())
+        Dim D1 As Long = DateDiff(DateInterval.Day, EndDay, Now())
         If D0 < 0 Then
             shiLingN = False
         ElseIf D1 < 0 Then

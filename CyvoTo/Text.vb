@@ -189,7 +189,7 @@ Public Class Text
                 m = InStr(m + 1, Fname, "\")
                 TmpStr = Left(Fname, m - 1)
                 If FordFn.blnFileExist(TmpStr) = False Then
-                    FordFn.BulidFord(TmpStr)
+                    FordFn.BuildFord(TmpStr)
                 End If
                 i = i + 1
                 If i > 50 Then Exit Do
@@ -209,14 +209,14 @@ Public Class Text
                 Exit Sub
             End If
             Dim MyReplace As New MyReplace
-            Dim TempsMyTemp As New StreamReader(FileName)
+            Dim Reader As New StreamReader(FileName)
             Dim TempStr As String = ""
             Dim xa As Integer = 0
             Dim xb As Integer = 0
             Do
                 Threading.Thread.Sleep(1)
                 If StopRun = True Then Exit Do
-                TempStr = TempsMyTemp.ReadLine()
+                TempStr = Reader.ReadLine()
                 If Not TempStr Is Nothing Then
                     ' Lines starting with "[" are section markers, not names. xa counts lines read
                     ' and xb counts matches, reported as "xb/xa".
@@ -246,7 +246,7 @@ Public Class Text
                 ' it.
                 Threading.Thread.Sleep(ThSleep)
             Loop Until TempStr Is Nothing
-            TempsMyTemp.Close()
+            Reader.Close()
             RaiseEvent MyEvent("RunOver", "")
         Catch ex As Exception
             Debug.Print(ex.ToString)
@@ -314,14 +314,14 @@ Public Class Text
     End Sub
     Public Sub GetByL()
         Try
-            Dim TempsMyTemp As New StreamReader(FileName)
+            Dim Reader As New StreamReader(FileName)
             Dim TempStr As String = ""
             Dim TempD_info As D_info
 
             Dim xa As Integer = 0
             Do
                 If StopRun = True Then Exit Do
-                TempStr = TempsMyTemp.ReadLine()
+                TempStr = Reader.ReadLine()
                 If Not TempStr Is Nothing Then
                     If Left(TempStr, 1) = "[" Then
                         Continue Do
@@ -344,7 +344,7 @@ Public Class Text
                 End If
                 Threading.Thread.Sleep(ThSleep)
             Loop Until TempStr Is Nothing
-            TempsMyTemp.Close()
+            Reader.Close()
             RaiseEvent MyEvent("RunOver", "")
         Catch ex As Exception
             Debug.Print(ex.ToString)
@@ -413,7 +413,7 @@ Public Class Text
                 m = InStr(m + 1, FileName, "\")
                 TmpStr = Left(FileName, m - 1)
                 If FordFn.blnFileExist(TmpStr) = False Then
-                    FordFn.BulidFord(TmpStr)
+                    FordFn.BuildFord(TmpStr)
                 End If
                 Threading.Thread.Sleep(10)
                 i = i + 1
@@ -436,7 +436,7 @@ Public Class Text
                 m = InStr(m + 1, FileName, "\")
                 TmpStr = Left(FileName, m - 1)
                 If FordFn.blnFileExist(TmpStr) = False Then
-                    FordFn.BulidFord(TmpStr)
+                    FordFn.BuildFord(TmpStr)
                 End If
                 Threading.Thread.Sleep(10)
                 i = i + 1

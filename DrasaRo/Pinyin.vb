@@ -225,13 +225,13 @@ Public Class Pinyin
             ' pattern.
             Dim Pattern As String = Trim(Me.ComboBox3._SelectStr.Replace(",", ""))
             GR = New ByGroup(Str1, Str2, Pattern, DomName)
-            ' The run flags are set before the thread starts, so Gabb sees the running, unpaused
+            ' The run flags are set before the thread starts, so Combine sees the running, unpaused
             ' state from its first step.
             GR._Isrun = True
             GR._Pause = False
             ' The handler is attached before Start, so the first results raised are not lost.
             AddHandler GR.ReturnDo, AddressOf MyRule_MyEvent
-            Dim MyDelegate As New ThreadStart(AddressOf GR.Gabb)
+            Dim MyDelegate As New ThreadStart(AddressOf GR.Combine)
             ' A background thread ends with the window.
             Dim MyThread As New Thread(MyDelegate) With {.IsBackground = True}
             MyThread.Start()

@@ -231,7 +231,7 @@ Public Class ReadyDel
             If Ford.blnFileExist(TxtPath & "\" & FileName) Then
                 Down_DownPro(FileName, "Downed", 100, 100, 100)
             Else
-                Ford.BulidFord(TxtPath)
+                Ford.BuildFord(TxtPath)
                 TxtPath = TxtPath & "\"
                 If Not Me.SetDoCom = "CN" Then
                     ' The yyyy-MM-dd selection is reformatted as month without a leading zero,

@@ -119,7 +119,7 @@ Public Class WebBox
                     Dim O As New CyvoTo.OpenUrl(s)
 
                     ' Runs on its own thread so this handler returns without waiting.
-                    Dim oThrd As New System.Threading.Thread(AddressOf O.ay)
+                    Dim oThrd As New System.Threading.Thread(AddressOf O.Open)
                     oThrd.Start()
                 End If
             End If

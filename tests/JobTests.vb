@@ -205,7 +205,7 @@ Public Class JobTests
         Dim Syllables As String = Rule.ReplaceCaseK("两位单拼")
         Dim Group As New ByGroup(Syllables, Syllables, "AB", ".com") With {._Isrun = True}
         AddHandler Group.ReturnDo, AddressOf Got.Take
-        Dim Run As New Thread(AddressOf Group.Gabb)
+        Dim Run As New Thread(AddressOf Group.Combine)
         Run.Start()
         Assert.True(WaitFor(Function() Got.Added.Count >= 3))
         Group._Isrun = False

@@ -30,10 +30,10 @@ Public Class RuleLanguageTests
 
     <Fact>
     Public Sub OnlyEnumerableRulesPass()
-        Assert.True(Rule.vilidate("4|1,2|.com"))
-        Assert.False(Rule.vilidate("4||.com"))
-        Assert.False(Rule.vilidate("ab|c d"))
-        Assert.False(Rule.vilidate(""))
+        Assert.True(Rule.validate("4|1,2|.com"))
+        Assert.False(Rule.validate("4||.com"))
+        Assert.False(Rule.validate("ab|c d"))
+        Assert.False(Rule.validate(""))
     End Sub
 
     <Fact>

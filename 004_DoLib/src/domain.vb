@@ -8,7 +8,7 @@ Public Class domain
         Return Rule.ChgStr(str)
     End Function
     Public Function vilidate(ByVal str As String) As Boolean
-        Return Rule.vilidate(str)
+        Return Rule.validate(str)
     End Function
     ''' <summary>
     ''' "no" for a free name; for a registered one "updated|created|expires", with UPERR, CRERR or
