@@ -204,8 +204,8 @@ Public Class DomainQ
             Re = "-"
         End If
         ' This strips the label so only the date text reaches FormatDate.
-        Dim PatMnam As Regex = New Regex((LCase(str + "\s*")))
-        Re = PatMnam.Replace(Re, "")
+        Dim Pattern As Regex = New Regex((LCase(str + "\s*")))
+        Re = Pattern.Replace(Re, "")
         DoName.UpTime = FormatDate(Re)
         pa = Nothing
     End Sub
@@ -225,8 +225,8 @@ Public Class DomainQ
         If Re = "" Then
             Re = "-"
         End If
-        Dim PatMnam As Regex = New Regex((LCase(str + "\s*")))
-        Re = PatMnam.Replace(Re, "")
+        Dim Pattern As Regex = New Regex((LCase(str + "\s*")))
+        Re = Pattern.Replace(Re, "")
         DoName.RegTime = FormatDate(Re)
         pa = Nothing
     End Sub
@@ -246,8 +246,8 @@ Public Class DomainQ
         If Re = "" Then
             Re = "-"
         End If
-        Dim PatMnam As Regex = New Regex((LCase(str + "\s*")))
-        Re = PatMnam.Replace(Re, "")
+        Dim Pattern As Regex = New Regex((LCase(str + "\s*")))
+        Re = Pattern.Replace(Re, "")
         DoName.OverTime = FormatDate(Re)
         pa = Nothing
     End Sub
@@ -456,18 +456,18 @@ Public Class DomainQ
             Else
                 v = v * 0.3
             End If
-            Dim VV As String
+            Dim ValStr As String
             ' The result is clamped to the range 500 to 2,000,000. A trailing "+" or "-" marks a
             ' clamped value.
             If v > 2000000 Then
-                VV = "2000000.00+"
+                ValStr = "2000000.00+"
             ElseIf v < 500 Then
-                VV = "500.00-"
+                ValStr = "500.00-"
             Else
-                VV = Format(v, "0.00")
+                ValStr = Format(v, "0.00")
             End If
 
-            DoName._Val = VV
+            DoName._Val = ValStr
         Catch ex As Exception
             ' A failed page fetch, a missing count text or a non-numeric count all give 0.
             DoName._Val = (0)

@@ -67,10 +67,10 @@ Public Class DownLoad
 
     Private Sub myWebclient_DownloadProgressChanged(ByVal sender As Object, ByVal e As System.Net.DownloadProgressChangedEventArgs) Handles myWebclient.DownloadProgressChanged
         ' TotalBytesToReceive is -1 when the server sends no length.
-        Dim impact As Double = e.TotalBytesToReceive
+        Dim itotal As Double = e.TotalBytesToReceive
         Dim istag As Double = e.BytesReceived
         Dim iper As Integer = e.ProgressPercentage '获取下载信息
-        RaiseEvent DownPro(FileName, "Downing", impact, istag, iper) '回传表示正在下载
+        RaiseEvent DownPro(FileName, "Downing", itotal, istag, iper) '回传表示正在下载
     End Sub
 
     Private Sub myWebclient_DownloadFileCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs) Handles myWebclient.DownloadFileCompleted
@@ -118,10 +118,10 @@ Public Class DownLoad
     End Function
 
     Private Function GetInfo(ByVal URL As String) As FileIn '获取网页信息
-        Dim functiontemp As New FileIn ' 实例类
+        Dim Info As New FileIn ' 实例类
         Try
-            functiontemp.FileType = URL.Substring(InStrRev(URL, ".") + 1, Len(URL) - InStrRev(URL, ".") - 1) '读信息
-            functiontemp.FileName = URL.Substring(InStrRev(URL, "/") + 1, Len(URL) - InStrRev(URL, "/") - 1) '读信息
+            Info.FileType = URL.Substring(InStrRev(URL, ".") + 1, Len(URL) - InStrRev(URL, ".") - 1) '读信息
+            Info.FileName = URL.Substring(InStrRev(URL, "/") + 1, Len(URL) - InStrRev(URL, "/") - 1) '读信息
             If URL.ToLower.StartsWith("http://") Or URL.ToLower.StartsWith("https://") Then '判断是否是 web
                 Dim MyWebReq As HttpWebRequest = WebRequest.Create(URL)
                 ' MaximumResponseHeadersLength is measured in kilobytes, so headers are limited to
@@ -130,8 +130,8 @@ Public Class DownLoad
                 MyWebReq.MaximumResponseHeadersLength = 4
                 MyWebReq.Credentials = CredentialCache.DefaultCredentials
                 Dim MyWebResp As HttpWebResponse = MyWebReq.GetResponse
-                functiontemp.FileSize = MyWebResp.ContentLength '读信息
-                functiontemp.FileOther = MyWebResp.Server
+                Info.FileSize = MyWebResp.ContentLength '读信息
+                Info.FileOther = MyWebResp.Server
                 MyWebResp.Close()
             ElseIf URL.ToLower.StartsWith("ftp://") Then '评断是否是ftp
                 Dim ftpRequest As FtpWebRequest = WebRequest.Create(URL) '评断是不是 
@@ -143,25 +143,25 @@ Public Class DownLoad
                 Dim ftpResponse As FtpWebResponse = Nothing
                 ftpResponse = ftpRequest.GetResponse()
                 Dim ftpStream As IO.Stream = ftpResponse.GetResponseStream
-                functiontemp.FileSize = ftpResponse.ContentLength '读取信息
+                Info.FileSize = ftpResponse.ContentLength '读取信息
                 ftpStream.Close()
                 ftpResponse.Close()
-                functiontemp.FileOther = ftpResponse.WelcomeMessage
+                Info.FileOther = ftpResponse.WelcomeMessage
             Else '其他则为未知
                 ' Unknown schemes get size 0, which AllowDown treats as missing data.
-                functiontemp.FileName = "molu" '提示未知文件
-                functiontemp.FileType = "molu"
-                functiontemp.FileSize = 0
-                functiontemp.FileOther = "molu"
+                Info.FileName = "molu" '提示未知文件
+                Info.FileType = "molu"
+                Info.FileSize = 0
+                Info.FileOther = "molu"
             End If
         Catch ex As Exception
             ' Any request failure returns size 0 and "404" markers, never an exception.
-            functiontemp.FileName = "404" '提示未知文件
-            functiontemp.FileType = "404"
-            functiontemp.FileSize = 0
-            functiontemp.FileOther = "404"
+            Info.FileName = "404" '提示未知文件
+            Info.FileType = "404"
+            Info.FileSize = 0
+            Info.FileOther = "404"
         End Try
-        Return functiontemp
+        Return Info
 
     End Function
 

@@ -19,13 +19,13 @@ Public Class FileToList
 
 
     Public Sub GetList() '进行相关遍历
-        Dim thread_hou As Thread
+        Dim ReadThread As Thread
         ' Decryption runs on a new thread, so MyReturn handlers run off the UI thread and must
         ' marshal to touch controls.
         Dim TheDec As New MyDes("", FileName)
         AddHandler TheDec.ReturnStr, AddressOf TheDec_ReturnStr
-        thread_hou = New Thread(AddressOf TheDec.ReadStr)
-        thread_hou.Start()
+        ReadThread = New Thread(AddressOf TheDec.ReadStr)
+        ReadThread.Start()
 
     End Sub
 

@@ -10,8 +10,8 @@ Public Class GetDoOtr
         AddHandler newGet.MyEvents, AddressOf newGet_MyEvents
         ' Fetches on a new thread, so ReturnStr is raised from that thread. GetAll swallows
         ' errors, and a failed fetch arrives as "ERROR! " text.
-        Dim GetThread_two As New Threading.Thread(AddressOf newGet.GetAll)
-        GetThread_two.Start()
+        Dim GetThread As New Threading.Thread(AddressOf newGet.GetAll)
+        GetThread.Start()
     End Sub
 
     Private Sub newGet_MyEvents(ByVal re As String) '获取全部

@@ -259,20 +259,20 @@ Public Class Latina
     Dim OrignalStr As String = InputStr
 
     Dim NTL As List(Of String) = OrderRemove(OrignalStr)
-    Dim strs As Array : Dim LetmDo As String
+    Dim strs As Array : Dim Converted As String
 
     For Each NTi As String In NTL.Distinct
       Try
-        LetmDo = replaceRoman(NTi)
+        Converted = replaceRoman(NTi)
         ' While paused, the word waits a second at a time until the pause ends or the run stops.
         Do While rulePause = True And AppIsRun
           Thread.Sleep(1000)
         Loop
         ' Stopping takes effect between words, so checks already queued still report.
         If AppIsRun = False Then Exit Sub
-        If IsCN(LetmDo) Then
-          LetmDo = RepTxt(LetmDo)
-          strs = Split(LetmDo, "|")
+        If IsCN(Converted) Then
+          Converted = RepTxt(Converted)
+          strs = Split(Converted, "|")
           ' Index 0 is empty, and the MinLen check drops it as long as MinLen is at least 1.
           For i As Integer = 0 To UBound(strs)
             ' The length excludes the suffix, and MaxLen is exclusive.
@@ -286,11 +286,11 @@ Public Class Latina
             End If
           Next
         Else
-          If Len(LetmDo) < MaxLen And Len(LetmDo) >= MinLen Then
+          If Len(Converted) < MaxLen And Len(Converted) >= MinLen Then
             For h As Integer = 0 To UBound(SuffArr)
               If SuffArr(h) <> "" Then
                 Thread.Sleep(200)
-                ReturnResult(NTi, LetmDo & SuffArr(h))
+                ReturnResult(NTi, Converted & SuffArr(h))
               End If
             Next
           End If
